@@ -5,7 +5,7 @@ using System.Reflection;
 using GalteZa.Common;
 using GalteZa.Classes;
 using GalteZa.DLCoreEngineCs;
-using GalteZa.DLLogger;
+using static GalteZa.DLLogger;
 using SqlTableZipConsole.Classes;
 
 namespace SSQZConsole

@@ -1,10 +1,11 @@
 using System;
 using System.Data;
 using System.IO;
+using GalteZa;
 using GalteZa.Classes;
 using GalteZa.Common;
 using GalteZa.DLCoreEngineCs;
-using GalteZa.DLLogger;
+using static GalteZa.DLLogger;
 
 namespace SqlTableZipConsole.Classes
 {
