@@ -17,3 +17,18 @@ Public Class SqlLibConnectionTests
     End Sub
 
 End Class
+
+Public Class SqlLibCatalogTests
+
+    <Theory>
+    <InlineData(SQLLibConnectionSettings.Server_Type_Enum.MySQL_Server, "mysql")>
+    <InlineData(SQLLibConnectionSettings.Server_Type_Enum.PostgreSQL_Type, "postgres")>
+    Public Sub GetDatabasesList_HidesSystemDatabasesUnlessAsked(serverType As SQLLibConnectionSettings.Server_Type_Enum, systemDb As String)
+        Dim lib1 As SqlLib = SqlLibConnectionTests.TestLib(serverType)
+        Dim names = Function(t As DataTable) t.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString).ToList
+        Assert.Contains("cymelor_test", names(lib1.GetDatabasesList(False)))
+        Assert.DoesNotContain(systemDb, names(lib1.GetDatabasesList(False)))
+        Assert.Contains(systemDb, names(lib1.GetDatabasesList(True, False, 0)))
+    End Sub
+
+End Class

@@ -68,13 +68,13 @@ Namespace GalteZa
             End Select
         End Function
 
-        ''' <summary>Runs Sql on a new connection and returns its rows; each parameter is bound by name (@name in Sql).</summary>
-        Public Function QueryDataTable(Sql As String, Optional Parameters As IDictionary(Of String, Object) = Nothing) As DataTable
+        ''' <summary>Runs Sql on a new connection and returns its rows; each parameter is bound by name (@name in Sql); a CommandTimeout of 0 waits without limit.</summary>
+        Public Function QueryDataTable(Sql As String, Optional Parameters As IDictionary(Of String, Object) = Nothing, Optional CommandTimeout As Integer = 0) As DataTable
             Using cn As DbConnection = CreateConnection()
                 cn.Open()
                 Using cmd As DbCommand = cn.CreateCommand()
                     cmd.CommandText = Sql
-                    cmd.CommandTimeout = 0
+                    cmd.CommandTimeout = CommandTimeout
                     If Parameters IsNot Nothing Then
                         For Each kv In Parameters
                             Dim p As DbParameter = cmd.CreateParameter()
