@@ -1,3 +1,4 @@
+Namespace CymeLor.UserControls
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class DLDataGridViewExtender
     Inherits System.Windows.Forms.DataGridView
@@ -29,3 +30,4 @@ Partial Class DLDataGridViewExtender
         components = New System.ComponentModel.Container()
     End Sub
 End Class
+End Namespace

@@ -231,12 +231,12 @@ Namespace CymeLor.UserControls
                     For Each ssc As StructColumnValueColor In ColumnValueColors
                         If Columns(e.ColumnIndex).Name.Equals(ssc.ColumnName) Then
                             If ssc.ValueStyle = ValueStyleEnum.Range And IsNumeric(e.Value) Then
-                                ' Example: MinValue 10, MaxValue 110, value 50 gives 50 * 100 /
-                                ' 100 = 50 as the blend step between Color1 and Color2. The result
-                                ' is converted to Long, so a fraction is rounded. An equal
+                                ' Example: MinValue 10, MaxValue 110, value 50 gives (50 - 10) *
+                                ' 100 / 100 = 40 as the blend step between Color1 and Color2. The
+                                ' result is converted to Long, so a fraction is rounded. An equal
                                 ' MinValue and MaxValue makes that conversion throw, and the catch
                                 ' below logs it.
-                                Dim inc As Long = (e.Value * 100) / (ssc.MaxValue - ssc.MinValue)
+                                Dim inc As Long = ((e.Value - ssc.MinValue) * 100) / (ssc.MaxValue - ssc.MinValue)
                                 Dim clr As Color = fx.CalcColorDiffFull(ssc.Color1, ssc.Color2, inc)
                                 e.CellStyle.BackColor = clr
                             End If
