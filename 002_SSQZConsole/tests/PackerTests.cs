@@ -48,7 +48,17 @@ namespace SSQZConsole.Tests
                     Assert.True(a is byte[] x && b is byte[] y ? x.SequenceEqual(y) : a.Equals(b) || Convert.ToDecimal(a).Equals(Convert.ToDecimal(b)),
                         src.Columns[c].ColumnName + ": " + a + " <> " + b);
                 }
-            Assert.Single(TestDb.Query(type, "SELECT * FROM information_schema.table_constraints WHERE table_name = 't3_rt_dst' AND constraint_type = 'PRIMARY KEY'").Rows);
+            string keys = "SELECT * FROM information_schema.table_constraints WHERE constraint_type = 'PRIMARY KEY' AND table_name = ";
+            Assert.Single(TestDb.Query(type, keys + "'t3_rt_dst'").Rows);
+
+            // Without AutoCreatePrimaryKey the file keeps no key; a column name may hold a dot.
+            TestDb.Drop(type, "t3_rt_nokey");
+            export.AutoCreatePrimaryKey = false;
+            export.SqlQuery = "SELECT id AS \"a.b\" FROM t3_rt_src".Replace('"', type == MySql ? '`' : '"');
+            import.OutputTable = "t3_rt_nokey";
+            Assert.True(export.SqlToFile() && import.FileToSql(), export.SqlToFileLastMessage + import.SqlToFileLastMessage);
+            Assert.Empty(TestDb.Query(type, keys + "'t3_rt_nokey'").Rows);
+            Assert.Equal("a.b", TestDb.Query(type, "SELECT * FROM t3_rt_nokey").Columns[0].ColumnName);
         }
 
         [Fact]

@@ -138,7 +138,7 @@ namespace GalteZa.Classes
                             DataColumn c = t.Columns.Add(name, type);
                             if (type == typeof(DateTime))
                                 c.DateTimeMode = DataSetDateTime.Unspecified;
-                            if (SchemaFlag(schema, i, "IsKey"))
+                            if (AutoCreatePrimaryKey && SchemaFlag(schema, i, "IsKey"))
                                 keys.Add(c);
                             fields.Add(i);
                         }
@@ -182,12 +182,15 @@ namespace GalteZa.Classes
             return t;
         }
 
-        private string QuoteName(string name)
+        /// <summary>A table name, name or schema.name, with each part quoted for the server type.</summary>
+        private string QuoteName(string name) => string.Join(".", name.Split('.').Select(p => Quote(p.Trim('[', ']', '`', '"', ' '))));
+
+        private string Quote(string identifier)
         {
             string open = "\"", close = "\"";
             if (SqlConnectionSettings.Server_Type == SQLLibConnectionSettings.Server_Type_Enum.SQLServer) { open = "["; close = "]"; }
             if (SqlConnectionSettings.Server_Type == SQLLibConnectionSettings.Server_Type_Enum.MySQL_Server) open = close = "`";
-            return string.Join(".", name.Split('.').Select(p => open + p.Trim('[', ']', '`', '"', ' ').Replace(close, close + close) + close));
+            return open + identifier.Replace(close, close + close) + close;
         }
 
         private static bool TableExists(DbConnection cn, string table)
@@ -205,9 +208,9 @@ namespace GalteZa.Classes
 
         private string CreateTableSql(SqlLib lib, DataTable t, string table)
         {
-            var columns = t.Columns.Cast<DataColumn>().Select(c => QuoteName(c.ColumnName) + " " + lib.ConvertDataTableTypeToSQLTypeAndSize(c.DataType.FullName, TextLength(t, c))).ToList();
+            var columns = t.Columns.Cast<DataColumn>().Select(c => Quote(c.ColumnName) + " " + lib.ConvertDataTableTypeToSQLTypeAndSize(c.DataType.FullName, TextLength(t, c))).ToList();
             if (t.PrimaryKey.Length > 0)
-                columns.Add("PRIMARY KEY (" + string.Join(", ", t.PrimaryKey.Select(c => QuoteName(c.ColumnName))) + ")");
+                columns.Add("PRIMARY KEY (" + string.Join(", ", t.PrimaryKey.Select(c => Quote(c.ColumnName))) + ")");
             return "CREATE TABLE " + table + " (" + string.Join(", ", columns) + ")";
         }
 
@@ -235,7 +238,7 @@ namespace GalteZa.Classes
             using (DbCommand cmd = cn.CreateCommand())
             {
                 cmd.CommandTimeout = 0;
-                cmd.CommandText = "INSERT INTO " + table + " (" + string.Join(", ", t.Columns.Cast<DataColumn>().Select(c => QuoteName(c.ColumnName))) +
+                cmd.CommandText = "INSERT INTO " + table + " (" + string.Join(", ", t.Columns.Cast<DataColumn>().Select(c => Quote(c.ColumnName))) +
                     ") VALUES (" + string.Join(", ", t.Columns.Cast<DataColumn>().Select(c => "@p" + c.Ordinal)) + ")";
                 foreach (DataColumn c in t.Columns)
                 {
