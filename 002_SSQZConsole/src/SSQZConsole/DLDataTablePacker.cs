@@ -148,7 +148,9 @@ namespace GalteZa.Classes
                             for (int j = 0; j < fields.Count; j++)
                             {
                                 object v = r.GetValue(fields[j]);
-                                values[j] = v is DBNull || t.Columns[j].DataType != typeof(string) ? v : Convert.ToString(v, CultureInfo.InvariantCulture);
+                                if (!(v is DBNull) && t.Columns[j].DataType == typeof(string))
+                                    v = v is Array a ? "{" + string.Join(",", a.Cast<object>()) + "}" : Convert.ToString(v, CultureInfo.InvariantCulture);
+                                values[j] = v;
                             }
                             t.Rows.Add(values);
                             if (++Stats.Rows % Math.Max(1, BufferSize) == 0)
