@@ -88,12 +88,14 @@ namespace SSQZConsole.Tests
             Assert.Contains("File not found: /nonexistent/x.sqz", output);
 
             // A connection string names SQL Server, which does not listen on this port.
-            string file = TestDb.SqzFile(MySql);
-            output = StartTests.RunConsole(new StringReader(""), "action=import", "importfile=" + file, "importtablename=t3_none",
-                "importserverconnectionstring=Server=127.0.0.1,1;User Id=sa;Password=x;Connect Timeout=3");
+            string file = TestDb.SqzFile(MySql), connection = "Server=127.0.0.1,1;User Id=sa;Password=x;Connect Timeout=3";
+            var sqlServer = new SqlLib();
+            sqlServer.Settings = sqlServer.ConnectionStringToSqlSettings(connection, SQLLibConnectionSettings.Server_Type_Enum.SQLServer);
+            string refused = Assert.ThrowsAny<Exception>(() => sqlServer.CreateConnection().Open()).Message;
+            output = StartTests.RunConsole(new StringReader(""), "action=import", "importfile=" + file, "importtablename=t3_none", "importserverconnectionstring=" + connection);
             Assert.Contains("Data Import Started", output);
             Assert.DoesNotContain("Import Completed", output);
-            Assert.Contains("SNI", output);
+            Assert.Contains(refused, output);
         }
     }
 }
