@@ -8,6 +8,7 @@ Partial Public Class ExampleForm
         Text = "CymeLor controls"
         ClientSize = New Size(1000, 700)
         Controls.Add(Tabs)
+        AddVisualPage()
     End Sub
 
     Private Function AddPage(Title As String) As TabPage

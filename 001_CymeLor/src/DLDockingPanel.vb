@@ -186,6 +186,10 @@ Public Class DLDockingPanel
 
     End Sub
 
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
     Private Sub DLDockingPanel_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         ' This is the width that expanding returns to.
         OriginalUndockSize = Me.Width

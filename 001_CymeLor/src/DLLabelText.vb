@@ -120,7 +120,7 @@ Public Class DLLabelText
     End Property
 
     Dim OverrideAllowed As Boolean
-    Private Sub txtValue_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtValue_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtValue.KeyDown
         If TextEnforcedAllowedChars = True Then
             If e.Alt = True Or e.Control = True Or e.KeyCode = Keys.Delete Or e.KeyCode = Keys.Back Or e.KeyCode = Keys.Clear Then  'allow backspace's, deletes etc
                 OverrideAllowed = True
@@ -130,7 +130,7 @@ Public Class DLLabelText
         End If
     End Sub
 
-    Private Sub txtValue_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtValue_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtValue.KeyPress
         If TextEnforcedAllowedChars = True And OverrideAllowed = False Then
             If TextAllowedChars.IndexOf(e.KeyChar) <> -1 Then  'if within the allowed chars allow it...
             Else

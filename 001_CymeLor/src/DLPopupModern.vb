@@ -24,6 +24,16 @@ Public Class DLPopupModern
     End Sub
 
 
+    Private Sub GradientPanelWrapper1_MouseDown(sender As Object, e As MouseEventArgs) Handles GradientPanelWrapper1.MouseDown
+        _mouseDown = e.Button = MouseButtons.Left
+        _downX = e.X
+        _downY = e.Y
+    End Sub
+
+    Private Sub GradientPanelWrapper1_MouseUp(sender As Object, e As MouseEventArgs) Handles GradientPanelWrapper1.MouseUp
+        _mouseDown = False
+    End Sub
+
     Private Sub GradientPanelWrapper1_MouseMove(sender As Object, e As MouseEventArgs) Handles GradientPanelWrapper1.MouseMove
         If Moveable Then
             _MoveWindow(e)

@@ -7,6 +7,16 @@ Public Class DLWindowResizer
 
     Public Event ResizeCompleted() 'Occurs when the resizing is completed
 
+    ''' <summary>The grip images of ImageList1, by index, for IconStyle.</summary>
+    Public Enum IconStyleEnum
+        Style1 = 0
+        Style2 = 1
+        Style3 = 2
+        Style4 = 3
+        Style5 = 4
+        Style6 = 5
+    End Enum
+
     ''' <summary>
     ''' _busy drops MouseMove events that arrive while a resize is still running, for example
     ''' through DoEvents.
@@ -166,3 +176,8 @@ Public Class DLWindowResizer
         InitializeComponent()
     End Sub
 End Class
+
+''' <summary>Grip images of DLWindowResizer by name, for IconStyle.</summary>
+Public Enum WindowResizeGripIcon
+    Icon_Star01 = 0
+End Enum

@@ -24,10 +24,10 @@ Partial Class DLWindowTitle2
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(DLWindowTitle2))
         Me.FlowLayoutPanel1 = New System.Windows.Forms.FlowLayoutPanel()
-        Me.DlAlphaButtonMin = New DLCoreEngineCo.DLAlphaButton()
-        Me.DlAlphaButtonMax = New DLCoreEngineCo.DLAlphaButton()
-        Me.DlAlphaButtonClose = New DLCoreEngineCo.DLAlphaButton()
-        Me.DlGradientLabel1 = New DLCoreEngineCo.DLGradientLabel()
+        Me.DlAlphaButtonMin = New DLAlphaButton()
+        Me.DlAlphaButtonMax = New DLAlphaButton()
+        Me.DlAlphaButtonClose = New DLAlphaButton()
+        Me.DlGradientLabel1 = New DLGradientLabel()
         Me.FlowLayoutPanel1.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -248,10 +248,10 @@ Partial Class DLWindowTitle2
 
     End Sub
 
-    Friend WithEvents DlGradientLabel1 As DLCoreEngineCo.DLGradientLabel
+    Friend WithEvents DlGradientLabel1 As DLGradientLabel
     Friend WithEvents FlowLayoutPanel1 As System.Windows.Forms.FlowLayoutPanel
-    Friend WithEvents DlAlphaButtonMin As DLCoreEngineCo.DLAlphaButton
-    Friend WithEvents DlAlphaButtonMax As DLCoreEngineCo.DLAlphaButton
-    Friend WithEvents DlAlphaButtonClose As DLCoreEngineCo.DLAlphaButton
+    Friend WithEvents DlAlphaButtonMin As DLAlphaButton
+    Friend WithEvents DlAlphaButtonMax As DLAlphaButton
+    Friend WithEvents DlAlphaButtonClose As DLAlphaButton
 
 End Class
