@@ -21,7 +21,7 @@ Partial Public Class ExampleForm
         Dim title2 As New DLWindowTitle2 With {.Location = New Point(10, 225), .Size = New Size(420, 40)}
         Dim docking As New DLDockingPanel With {.Title = "DLDockingPanel", .Dock = DockStyle.Right}
         Dim window As New Form With {.TopLevel = False, .FormBorderStyle = FormBorderStyle.None, .Text = "DLPopupModern",
-                                     .Location = New Point(10, 280), .Size = New Size(560, 240)}
+                                     .Location = New Point(10, 280), .Size = New Size(560, 260)}
         Dim popup As New DLPopupModern With {.Dock = DockStyle.Fill, .BackColor = SystemColors.Control}
         window.Controls.Add(popup)
         ' Without the designer's fonts, scaling leaves the title narrower than the popup.
@@ -31,7 +31,7 @@ Partial Public Class ExampleForm
         Dim where As New DLLocationIndicator With {.Location = New Point(20, 190), .Width = 200, .BackColor = Color.Transparent}
         window.Controls.Add(where)
         where.BringToFront()
-        page.Controls.AddRange(New Control() {heading, button, counter, links, digits, smart, title2, docking, window})
+        page.Controls.AddRange(New Control() {window, heading, button, counter, links, digits, smart, title2, docking})
         window.Show()
         where.SetValues()
     End Sub
