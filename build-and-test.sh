@@ -4,7 +4,7 @@ set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 
-for p in 001_CymeLor/tests/Tests.vbproj 002_SSQZConsole/tests/Tests.csproj; do
+for p in 001_CymeLor/tests/Tests.vbproj 002_SSQZConsole/tests/Tests.csproj 001_CymeLor/example/Example.vbproj; do
   dotnet build -nologo -v q "$p"
 done
 
