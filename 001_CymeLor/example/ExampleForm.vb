@@ -8,6 +8,7 @@ Partial Public Class ExampleForm
         Text = "CymeLor controls"
         ClientSize = New Size(1000, 700)
         Controls.Add(Tabs)
+        AddVisualPage()
         AddDataPage()
     End Sub
 
