@@ -3,7 +3,8 @@ Imports GalteZa
 
 Partial Public Class ExampleForm
 
-    ''' <summary>The data controls: tree, grid, debug console and completion box, all logging to one DLLogger.</summary>
+    ''' <summary>The data controls: tree, grid, SQL editor, table viewer, completion box, data type selector and
+    ''' the debug console they log to. The table viewer reads MariaDB on CYMELOR_SERVER (default localhost).</summary>
     Private Sub AddDataPage()
         Dim page As TabPage = AddPage("Data controls")
         Dim grid As New TableLayoutPanel With {.Dock = DockStyle.Fill, .ColumnCount = 3, .RowCount = 2}
@@ -58,7 +59,7 @@ Partial Public Class ExampleForm
         For i As Integer = 0 To 7
             table.Rows.Add(i + 1, "Item " & Chr(65 + i), i * 100 \ 7)
         Next
-        Dim dataGrid As New DLDataGridViewExtender With {.ShowRowNumber = True, .RowHeadersWidth = 50, .Mylogger = logger, .AllowUserToAddRows = False, .ReadOnly = True, .DataSource = table,
+        Dim dataGrid As New DLDataGridViewExtender With {.ShowRowNumber = True, .RowHeadersWidth = 50, .Mylogger = logger, .AllowUserToAddRows = False, .ReadOnly = True,
             .ColumnColors = {New DLDataGridViewExtender.StructColumnColor With {.ColumnName = "item", .Color = Color.LightYellow}},
             .ColumnValueColors = {New DLDataGridViewExtender.StructColumnValueColor With {.ColumnName = "qty", .ValueStyle = DLDataGridViewExtender.ValueStyleEnum.Range,
                                   .Color1 = Color.White, .Color2 = Color.Red, .MinValue = 0, .MaxValue = 100}}}
@@ -77,22 +78,44 @@ Partial Public Class ExampleForm
         AddHandler completion.intellisenseItemSelected, Sub(item) logger.WriteToLog("Completion chose " & item)
         host.Controls.Add(completion)
         host.Controls.Add(txtName)
-        cell("DLIntellisenseBox", 2, 0, host, {})
+        host.Controls.Add(New DLDataTypeSelector With {.Location = New Point(5, 250)})
+        cell("DLIntellisenseBox, DLDataTypeSelector", 2, 0, host, {})
 
-        AddHandler Shown, Sub()
-                              btnFind.PerformClick()
-                              tree.Nodes("Customers").Checked = True
-                              dataGrid.ClearSelection()
-                              dataGrid.Rows(1).Cells(1).Selected = True
-                              dataGrid.Rows(1).Cells(2).Selected = True
-                              btnCopy.PerformClick()
-                              logger.WriteToLog("A debug line, hidden by the console's filter", DLLogger.LogSeverity_Enum.Debug)
-                              logger.WriteToLog("A warning", DLLogger.LogSeverity_Enum.WARNING)
-                              logger.WriteToLog("An error", DLLogger.LogSeverity_Enum.ERROR)
-                              Threading.Tasks.Task.Run(Sub() logger.WriteToLog("Written from a worker thread"))
-                              txtName.Text = "or"
-                              txtName.Focus()
-                          End Sub
+        ' SQL editor: keywords coloured from AppAddOns/OSQL.xshd; the search box highlights matches.
+        Dim editor As New DLSQLEditor With {.ToolbarVisible = True,
+            .Text = "-- orders of the week" & vbCrLf & "SELECT o.id, o.customer, SUM(l.qty) AS qty" & vbCrLf & "FROM orders o JOIN order_lines l ON l.order_id = o.id" &
+                    vbCrLf & "WHERE o.created > '2024-01-01' AND o.state <> 'void'" & vbCrLf & "GROUP BY o.id, o.customer ORDER BY qty DESC"}
+        cell("DLSQLEditor", 0, 1, editor, {})
+
+        ' Table viewer: a query on MariaDB, or the grid's table when the server does not answer.
+        Dim viewer As New DLTableViewer With {.SendEventInsteadOfClosing = True, .AllowModifySQL = True, .WR = New Common.DLProjectWrapper(logger),
+            .SqlStatement = "SELECT table_schema, table_name, table_type FROM information_schema.tables ORDER BY 1, 2",
+            .SqlLibConnection = New SqlLib With {.LoggerObject = logger, .Settings = New SQLLibConnectionSettings With {
+                .Server_Type = SQLLibConnectionSettings.Server_Type_Enum.MySQL_Server, .Server_Address = If(Environment.GetEnvironmentVariable("CYMELOR_SERVER"), "localhost"),
+                .Username = "cymelor", .Password = "cymelor", .Database = "cymelor_test", .Authentication_Type = SQLLibConnectionSettings.Authentication_Type_Enum.SQL_Authentication}}}
+        cell("DLTableViewer", 2, 1, viewer, {})
+
+        ' Once the tab first shows: bind, search, check, copy, log, query and type.
+        Dim started As Boolean = False
+        AddHandler page.VisibleChanged, Sub()
+                                            If started OrElse Not page.Visible Then Return
+                                            started = True
+                                            dataGrid.DataSource = table
+                                            dataGrid.AutoResizeColumns()
+                                            btnFind.PerformClick()
+                                            tree.Nodes("Customers").Checked = True
+                                            dataGrid.ClearSelection()
+                                            dataGrid.Rows(1).Cells(1).Selected = True
+                                            dataGrid.Rows(1).Cells(2).Selected = True
+                                            btnCopy.PerformClick()
+                                            logger.WriteToLog("A debug line, hidden by the console's filter", DLLogger.LogSeverity_Enum.Debug)
+                                            logger.WriteToLog("A warning", DLLogger.LogSeverity_Enum.WARNING)
+                                            logger.WriteToLog("An error", DLLogger.LogSeverity_Enum.ERROR)
+                                            Threading.Tasks.Task.Run(Sub() logger.WriteToLog("Written from a worker thread"))
+                                            If Not viewer.ShowTable() Then viewer.ShowTable(table)
+                                            txtName.Text = "or"
+                                            txtName.Focus()
+                                        End Sub
     End Sub
 
 End Class
