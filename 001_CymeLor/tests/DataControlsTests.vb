@@ -1,21 +1,34 @@
 Imports CymeLor.UserControls
 Imports GalteZa
 
-''' <summary>Hosts a control on a shown form, so that it has a handle and raises its events.</summary>
-Public Module FormHost
-    Public Function Show(Of T As Control)(c As T) As T
+' Forms shown by one test class take the focus from another's, so the classes run one after another.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>Hosts controls on shown forms, so that they have handles and raise their events; the forms close after each test.</summary>
+Public MustInherit Class FormTest
+    Implements IDisposable
+
+    Private ReadOnly forms As New List(Of Form)
+
+    Protected Function Show(Of T As Control)(c As T) As T
         Dim f As New Form With {.ClientSize = New Size(600, 400)}
         c.Dock = DockStyle.Fill
         f.Controls.Add(c)
         f.Show()
         Application.DoEvents()
+        forms.Add(f)
         Return c
     End Function
-End Module
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        forms.ForEach(Sub(f) f.Dispose())
+    End Sub
+End Class
 
 Public Class DLTreeViewExtenderTests
+    Inherits FormTest
 
-    Private Shared Function NewTree() As DLTreeViewExtender
+    Private Function NewTree() As DLTreeViewExtender
         Dim tree = Show(New DLTreeViewExtender With {.CheckBoxes = True})
         For Each group In {"Customers:Alice,Bob", "Orders:Order 1001,Order 1002"}
             Dim parts = group.Split(":"c)
@@ -85,8 +98,9 @@ Public Class DLTreeViewExtenderTests
 End Class
 
 Public Class DLDataGridViewExtenderTests
+    Inherits FormTest
 
-    Private Shared Function NewGrid() As DLDataGridViewExtender
+    Private Function NewGrid() As DLDataGridViewExtender
         Dim t As New DataTable
         t.Columns.Add("item", GetType(String))
         t.Columns.Add("qty", GetType(Integer))
@@ -167,6 +181,7 @@ Public Class DLDataGridViewExtenderTests
 End Class
 
 Public Class DLDebugConsoleTests
+    Inherits FormTest
 
     Private Shared Function Box(console As DLDebugConsole) As RichTextBox
         Return console.Controls.OfType(Of RichTextBox).Single
@@ -220,6 +235,7 @@ Public Class DLDebugConsoleTests
 End Class
 
 Public Class DLIntellisenseBoxTests
+    Inherits FormTest
 
     <Fact>
     Public Sub TypingPopsUpMatchesAndEnterTakesTheChosenItem()

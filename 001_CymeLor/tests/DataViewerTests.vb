@@ -13,8 +13,9 @@ Public Module ControlSearch
 End Module
 
 Public Class DLSQLEditorTests
+    Inherits FormTest
 
-    Private Shared Function NewEditor(text As String) As DLSQLEditor
+    Private Function NewEditor(text As String) As DLSQLEditor
         Dim ed = Show(New DLSQLEditor)
         ed.Text = text
         Return ed
@@ -72,6 +73,7 @@ Public Class DLSQLEditorTests
 End Class
 
 Public Class DLTableViewerTests
+    Inherits FormTest
 
     Private Shared Function Rows(viewer As DLTableViewer) As String()
         Dim grid = AllControls(viewer).OfType(Of DataGridView).Single
@@ -128,6 +130,7 @@ Public Class DLTableViewerTests
 End Class
 
 Public Class DLDataTypeSelectorTests
+    Inherits FormTest
 
     <Fact>
     Public Sub ListsTheSqlDataTypesFromTheSettings()
