@@ -82,7 +82,7 @@ Partial Public Class ExampleForm
         cell("DLIntellisenseBox, DLDataTypeSelector", 2, 0, host, {})
 
         ' SQL editor: keywords coloured from AppAddOns/OSQL.xshd; the search box highlights matches.
-        Dim editor As New DLSQLEditor With {.ToolbarVisible = True,
+        Dim editor As New DLSQLEditor With {.ToolbarVisible = True, .ShowContexMenu = True,
             .Text = "-- orders of the week" & vbCrLf & "SELECT o.id, o.customer, SUM(l.qty) AS qty" & vbCrLf & "FROM orders o JOIN order_lines l ON l.order_id = o.id" &
                     vbCrLf & "WHERE o.created > '2024-01-01' AND o.state <> 'void'" & vbCrLf & "GROUP BY o.id, o.customer ORDER BY qty DESC"}
         cell("DLSQLEditor", 0, 1, editor, {})
