@@ -101,6 +101,7 @@ Public Class DLSQLEditor
     End Property
 
     Private Sub ReportError(ByVal ex As Exception, Optional sExtra As String = "")
+        Console.WriteLine(ex.Message)
     End Sub
 
     Private Sub DocumentEventHandler(sender As Object, e As ICSharpCode.TextEditor.Document.DocumentEventArgs)
