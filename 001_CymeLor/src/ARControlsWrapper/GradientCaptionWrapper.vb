@@ -45,7 +45,7 @@ Namespace ARControlsWrapper
             End Get
             Set(value As Image)
                 _Image = value
-                Panel.Invalidate()
+                Surface.Invalidate()
             End Set
         End Property
 
@@ -55,7 +55,7 @@ Namespace ARControlsWrapper
             End Get
             Set(value As ImageList)
                 _ImageList = value
-                Panel.Invalidate()
+                Surface.Invalidate()
             End Set
         End Property
 
@@ -65,7 +65,7 @@ Namespace ARControlsWrapper
             End Get
             Set(value As Integer)
                 _ImageIndex = value
-                Panel.Invalidate()
+                Surface.Invalidate()
             End Set
         End Property
 
@@ -75,7 +75,7 @@ Namespace ARControlsWrapper
             End Get
             Set(value As String)
                 _ImageKey = If(value, "")
-                Panel.Invalidate()
+                Surface.Invalidate()
             End Set
         End Property
 
@@ -85,7 +85,7 @@ Namespace ARControlsWrapper
             End Get
             Set(value As ContentAlignment)
                 _ImageAlign = value
-                Panel.Invalidate()
+                Surface.Invalidate()
             End Set
         End Property
 
@@ -102,9 +102,9 @@ Namespace ARControlsWrapper
         Private Function ImageBounds() As Rectangle
             Dim shown As Image = ShownImage()
             If shown Is Nothing Then Return Rectangle.Empty
-            Dim side As Integer = Math.Max(1, Math.Min(Panel.Height - 4, shown.Height))
+            Dim side As Integer = Math.Max(1, Math.Min(Surface.Height - 4, shown.Height))
             Dim size As New Size(shown.Width * side \ Math.Max(1, shown.Height), side)
-            Return AlignIn(Rectangle.Inflate(Panel.ClientRectangle, -4, -2), size, _ImageAlign)
+            Return AlignIn(Rectangle.Inflate(Surface.ClientRectangle, -4, -2), size, _ImageAlign)
         End Function
 
         ''' <summary>A caption beside a left or right image starts or ends at the image.</summary>

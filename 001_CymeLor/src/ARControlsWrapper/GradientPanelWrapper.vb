@@ -10,14 +10,14 @@ Namespace ARControlsWrapper
     Public Class GradientPanelWrapper
         Inherits UserControl
 
-        Protected WithEvents Panel As New Ascend.Windows.Forms.GradientPanel With {.Dock = DockStyle.Fill, .BackColor = Color.Transparent}
+        Protected WithEvents Surface As New Ascend.Windows.Forms.GradientPanel With {.Dock = DockStyle.Fill, .BackColor = Color.Transparent}
         Private _Caption As String = ""
         Private _TextAlign As ContentAlignment = ContentAlignment.MiddleLeft
 
         Public Sub New()
             SetStyle(ControlStyles.SupportsTransparentBackColor, True)
             BackColor = Color.Transparent
-            Controls.Add(Panel)
+            Controls.Add(Surface)
         End Sub
 
         Public Property Caption As String
@@ -26,7 +26,7 @@ Namespace ARControlsWrapper
             End Get
             Set(value As String)
                 _Caption = If(value, "")
-                Panel.Invalidate()
+                Surface.Invalidate()
             End Set
         End Property
 
@@ -36,70 +36,70 @@ Namespace ARControlsWrapper
             End Get
             Set(value As ContentAlignment)
                 _TextAlign = value
-                Panel.Invalidate()
+                Surface.Invalidate()
             End Set
         End Property
 
         Public Property Alpha As Integer
             Get
-                Return Panel.Alpha
+                Return Surface.Alpha
             End Get
             Set(value As Integer)
-                Panel.Alpha = value
+                Surface.Alpha = value
             End Set
         End Property
 
         Public Property AntiAlias As Boolean
             Get
-                Return Panel.AntiAlias
+                Return Surface.AntiAlias
             End Get
             Set(value As Boolean)
-                Panel.AntiAlias = value
+                Surface.AntiAlias = value
             End Set
         End Property
 
         Public Property CornerRadius As Ascend.CornerRadius
             Get
-                Return Panel.CornerRadius
+                Return Surface.CornerRadius
             End Get
             Set(value As Ascend.CornerRadius)
-                Panel.CornerRadius = value
+                Surface.CornerRadius = value
             End Set
         End Property
 
         Public Property GradientHighColor As Color
             Get
-                Return Panel.GradientHighColor
+                Return Surface.GradientHighColor
             End Get
             Set(value As Color)
-                Panel.GradientHighColor = value
+                Surface.GradientHighColor = value
             End Set
         End Property
 
         Public Property GradientLowColor As Color
             Get
-                Return Panel.GradientLowColor
+                Return Surface.GradientLowColor
             End Get
             Set(value As Color)
-                Panel.GradientLowColor = value
+                Surface.GradientLowColor = value
             End Set
         End Property
 
         Public Property GradientMode As LinearGradientMode
             Get
-                Return Panel.GradientMode
+                Return Surface.GradientMode
             End Get
             Set(value As LinearGradientMode)
-                Panel.GradientMode = value
+                Surface.GradientMode = value
             End Set
         End Property
 
         Public Property RenderMode As Ascend.Windows.Forms.RenderMode
             Get
-                Return Panel.RenderMode
+                Return Surface.RenderMode
             End Get
             Set(value As Ascend.Windows.Forms.RenderMode)
-                Panel.RenderMode = value
+                Surface.RenderMode = value
             End Set
         End Property
 
@@ -119,7 +119,7 @@ Namespace ARControlsWrapper
 
         ''' <summary>The part of the panel the caption is written in.</summary>
         Protected Overridable Function TextArea() As Rectangle
-            Return Rectangle.Inflate(Panel.ClientRectangle, -4, 0)
+            Return Rectangle.Inflate(Surface.ClientRectangle, -4, 0)
         End Function
 
         ''' <summary>Where an item of the given size sits inside Bounds for a ContentAlignment.</summary>
@@ -132,51 +132,51 @@ Namespace ARControlsWrapper
             Return New Rectangle(New Point(x, y), ItemSize)
         End Function
 
-        Private Sub Panel_Paint(sender As Object, e As PaintEventArgs) Handles Panel.Paint
+        Private Sub Panel_Paint(sender As Object, e As PaintEventArgs) Handles Surface.Paint
             PaintContent(e.Graphics)
         End Sub
 
         Protected Overrides Sub OnForeColorChanged(e As EventArgs)
-            Panel.Invalidate()
+            Surface.Invalidate()
             MyBase.OnForeColorChanged(e)
         End Sub
 
         Protected Overrides Sub OnFontChanged(e As EventArgs)
-            Panel.Invalidate()
+            Surface.Invalidate()
             MyBase.OnFontChanged(e)
         End Sub
 
         ''' <summary>Controls put on the wrapper show in front of the panel.</summary>
         Protected Overrides Sub OnControlAdded(e As ControlEventArgs)
             MyBase.OnControlAdded(e)
-            If e.Control IsNot Panel Then e.Control.BringToFront()
+            If e.Control IsNot Surface Then e.Control.BringToFront()
         End Sub
 
-        Private Sub Panel_MouseDown(sender As Object, e As MouseEventArgs) Handles Panel.MouseDown
+        Private Sub Panel_MouseDown(sender As Object, e As MouseEventArgs) Handles Surface.MouseDown
             OnMouseDown(e)
         End Sub
 
-        Private Sub Panel_MouseMove(sender As Object, e As MouseEventArgs) Handles Panel.MouseMove
+        Private Sub Panel_MouseMove(sender As Object, e As MouseEventArgs) Handles Surface.MouseMove
             OnMouseMove(e)
         End Sub
 
-        Private Sub Panel_MouseUp(sender As Object, e As MouseEventArgs) Handles Panel.MouseUp
+        Private Sub Panel_MouseUp(sender As Object, e As MouseEventArgs) Handles Surface.MouseUp
             OnMouseUp(e)
         End Sub
 
-        Private Sub Panel_MouseClick(sender As Object, e As MouseEventArgs) Handles Panel.MouseClick
+        Private Sub Panel_MouseClick(sender As Object, e As MouseEventArgs) Handles Surface.MouseClick
             OnMouseClick(e)
         End Sub
 
-        Private Sub Panel_MouseDoubleClick(sender As Object, e As MouseEventArgs) Handles Panel.MouseDoubleClick
+        Private Sub Panel_MouseDoubleClick(sender As Object, e As MouseEventArgs) Handles Surface.MouseDoubleClick
             OnMouseDoubleClick(e)
         End Sub
 
-        Private Sub Panel_MouseEnter(sender As Object, e As EventArgs) Handles Panel.MouseEnter
+        Private Sub Panel_MouseEnter(sender As Object, e As EventArgs) Handles Surface.MouseEnter
             OnMouseEnter(e)
         End Sub
 
-        Private Sub Panel_MouseLeave(sender As Object, e As EventArgs) Handles Panel.MouseLeave
+        Private Sub Panel_MouseLeave(sender As Object, e As EventArgs) Handles Surface.MouseLeave
             OnMouseLeave(e)
         End Sub
 
