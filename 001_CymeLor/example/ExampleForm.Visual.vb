@@ -2,7 +2,7 @@ Partial Public Class ExampleForm
 
     ''' <summary>
     ''' The visual controls on one tab. The small window inside the tab is a borderless form holding a
-    ''' DLPopupModern, whose DLWindowTitle moves, maximises, shades and closes it and whose
+    ''' DLPopupModern, whose DLWindowTitle moves, maximises, restores and closes it and whose
     ''' DLWindowResizer resizes it; DLLocationIndicator shows where it is.
     ''' </summary>
     Private Sub AddVisualPage()
