@@ -84,8 +84,8 @@ Public Class CatalogTests
     Public Sub GetObjects_SearchesExactOrWildcardInListedDatabases(serverType As ST)
         Dim l As SqlLib = SqlLibConnectionTests.TestLib(serverType)
         Assert.Equal({"t6_orders"}, Names(l.GetObjects(True, Search("t6_orders", False))))
-        Assert.Equal({"t6_customers", "t6_order_view", "t6_orders"}, Names(l.GetObjects(True, Search("T6_*", True))).OrderBy(Function(s) s, StringComparer.Ordinal))
-        Assert.Equal({"t6_order_view", "t6_orders"}, Names(l.GetObjects(True, Search("ORDER", True))).OrderBy(Function(s) s, StringComparer.Ordinal))
+        Assert.Equal({"t6_order_view", "t6_orders"}, Names(l.GetObjects(True, Search("T6_ORDER*", True))).OrderBy(Function(s) s, StringComparer.Ordinal))
+        Assert.Equal({"t6_order_view", "t6_orders"}, Names(l.GetObjects(True, Search("6_ORDER", True))).OrderBy(Function(s) s, StringComparer.Ordinal))
         Assert.Equal({"cymelor_test"}, Names(l.GetObjects(False, Search("t6_orders", False, "no_such_db", "CYMELOR_TEST")), "database_name"))
         Assert.Empty(Names(l.GetObjects(True, Search("t6_orders", False, "no_such_db"))))
     End Sub

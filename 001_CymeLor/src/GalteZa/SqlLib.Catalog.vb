@@ -206,13 +206,7 @@ Namespace GalteZa
 
         ''' <summary>A SqlLib with the same settings that connects to another database of the server.</summary>
         Private Function OnDatabase(Database As String) As SqlLib
-            Dim s As SQLLibConnectionSettings
-            Using m As New IO.MemoryStream
-                Dim f As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
-                f.Serialize(m, Settings)
-                m.Position = 0
-                s = DirectCast(f.Deserialize(m), SQLLibConnectionSettings)
-            End Using
+            Dim s As SQLLibConnectionSettings = DeSerializeSettingsFromBase64(SerializeSettingsAsBase64String())
             s.Database = Database
             Return New SqlLib With {.Settings = s, .LoggerObject = LoggerObject}
         End Function
