@@ -115,10 +115,13 @@ Public Class CatalogTests
         stalled.Settings.Server_Port = CType(silent.LocalEndpoint, Net.IPEndPoint).Port
         stalled.Settings.ConnectionTimeout = 30
         Dim mtp As New SQLLibMultiplier(stalled)
+        Dim results As New List(Of SqlLib.QueryExecutionResultEnum)
+        AddHandler mtp.ServerQueryExecutionResult, Sub(r, s, q, x) results.Add(r)
         Threading.Tasks.Task.Delay(500).ContinueWith(Sub(x) mtp.CancelAllThreads())
         Dim watch As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew
         Assert.Null(mtp.ObjectSearch(Search("t6_orders", False), True, False))
         Assert.InRange(watch.ElapsedMilliseconds, 400, 10000)
+        Assert.Equal("QueryExecutionCancelled", String.Join(",", results))
         silent.Stop()
     End Sub
 

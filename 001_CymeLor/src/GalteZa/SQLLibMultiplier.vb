@@ -5,7 +5,7 @@ Namespace GalteZa
     ''' <summary>Runs one request on several servers, one SqlLib each, and joins their answers.</summary>
     Public Class SQLLibMultiplier
 
-        ''' <summary>Raised once per server, from the thread that searched it.</summary>
+        ''' <summary>Raised once per server, from the thread that searched it or, for a server still searching when the search is cancelled, from ObjectSearch's.</summary>
         Public Event ServerQueryExecutionResult(QueryExecutionResult As SqlLib.QueryExecutionResultEnum, ServerDetails As SQLLibConnectionSettings, QueryText As String, ExtraInfo As String)
 
         Public Property SqlLibs As New List(Of SqlLib)
@@ -23,40 +23,40 @@ Namespace GalteZa
         Public Function ObjectSearch(SearchParameters As SqlLib.StructObjectSearchParameters, RunAsync As Boolean, IncludeSystemDatabases As Boolean) As DataTable
             Dim cts As New CancellationTokenSource
             cancelSource = cts
+            Dim servers As List(Of SqlLib) = SqlLibs.ToList
+            Dim pending As New HashSet(Of SqlLib)(servers)
+            Dim report = Sub(server As SqlLib, outcome As SqlLib.QueryExecutionResultEnum, info As String)
+                             SyncLock pending
+                                 If Not pending.Remove(server) Then Return
+                             End SyncLock
+                             RaiseEvent ServerQueryExecutionResult(outcome, server.Settings, SearchParameters.SearchString, info)
+                         End Sub
             Dim result As New DataTable
             Dim searchOne = Sub(server As SqlLib)
-                                Dim outcome = SqlLib.QueryExecutionResultEnum.QueryExecutionCancelled
-                                Dim info As String = ""
+                                If cts.IsCancellationRequested Then Return
                                 Try
-                                    If Not cts.IsCancellationRequested Then
-                                        Dim t As DataTable = server.GetObjects(True, SearchParameters, IncludeSystemDatabases)
-                                        t.Columns.Add(New DataColumn("server", GetType(String)) With {.DefaultValue = server.Settings.Server_Address & " (" & server.Settings.Server_Type.ToString & ")"})
-                                        t.Columns("server").SetOrdinal(0)
-                                        If Not cts.IsCancellationRequested Then
-                                            SyncLock result
-                                                result.Merge(t)
-                                            End SyncLock
-                                            outcome = SqlLib.QueryExecutionResultEnum.QueryExecutionSuccess
-                                            info = t.Rows.Count & " object(s)"
-                                        End If
-                                    End If
+                                    Dim t As DataTable = server.GetObjects(True, SearchParameters, IncludeSystemDatabases)
+                                    t.Columns.Add(New DataColumn("server", GetType(String)) With {.DefaultValue = server.Settings.Server_Address & " (" & server.Settings.Server_Type.ToString & ")"})
+                                    t.Columns("server").SetOrdinal(0)
+                                    SyncLock result
+                                        result.Merge(t)
+                                    End SyncLock
+                                    report(server, SqlLib.QueryExecutionResultEnum.QueryExecutionSuccess, t.Rows.Count & " object(s)")
                                 Catch ex As Exception
-                                    outcome = SqlLib.QueryExecutionResultEnum.QueryExecutionFailed
-                                    info = ex.Message
+                                    report(server, SqlLib.QueryExecutionResultEnum.QueryExecutionFailed, ex.Message)
                                 End Try
-                                RaiseEvent ServerQueryExecutionResult(outcome, server.Settings, SearchParameters.SearchString, info)
                             End Sub
-            Dim servers As List(Of SqlLib) = SqlLibs.ToList
             Dim work As Task = If(RunAsync, Task.WhenAll(servers.Select(Function(s) Task.Run(Sub() searchOne(s)))), Task.Run(Sub() servers.ForEach(searchOne)))
             Try
                 work.Wait(cts.Token)
             Catch ex As OperationCanceledException
+                servers.ForEach(Sub(s) report(s, SqlLib.QueryExecutionResultEnum.QueryExecutionCancelled, ""))
                 Return Nothing
             End Try
             Return result
         End Function
 
-        ''' <summary>Stops the running search: ObjectSearch returns at once, and servers not yet answered report QueryExecutionCancelled.</summary>
+        ''' <summary>Stops the running search: ObjectSearch returns at once, and every server not yet answered reports QueryExecutionCancelled.</summary>
         Public Sub CancelAllThreads()
             cancelSource.Cancel()
         End Sub
