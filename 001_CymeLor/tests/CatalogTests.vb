@@ -125,4 +125,17 @@ Public Class CatalogTests
         silent.Stop()
     End Sub
 
+    <Fact>
+    Public Sub DLSqlObjectSearch_SearchesThroughItsMultiplier()
+        Dim mtp As New SQLLibMultiplier(SqlLibConnectionTests.TestLib(ST.MySQL_Server), SqlLibConnectionTests.TestLib(ST.PostgreSQL_Type))
+        Dim outcomes As New Collections.Concurrent.ConcurrentBag(Of String)
+        AddHandler mtp.ServerQueryExecutionResult, Sub(r, s, q, x) outcomes.Add(q & ": " & x)
+        Using search As New DLSqlObjectSearch With {.RepositorySqlMultiplierObject = mtp}
+            search.Controls.Find("txtSearch", True)(0).Text = "t6_order*"
+            DirectCast(search.Controls.Find("chkWildCard", True)(0), CheckBox).Checked = True
+            search.GoSearch()
+        End Using
+        Assert.Equal({"t6_order*: 2 object(s)", "t6_order*: 2 object(s)"}, outcomes)
+    End Sub
+
 End Class
