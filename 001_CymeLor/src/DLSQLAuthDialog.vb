@@ -1166,7 +1166,7 @@ Partial Public Class DLSQLAuthDialog
     Private Function getDefaultDatabase(ByVal currentValue As String, Optional dontModifyUserDefined As Boolean = True) As String
 
         'check if it's not one of the defaults
-        If dontModifyUserDefined = True AndAlso currentValue <> defaultDatabaseSQLServer And currentValue <> defaultDatabaseMySQL And currentValue <> defaultDatabasePostgreSQL Then
+        If dontModifyUserDefined = True AndAlso currentValue <> "" AndAlso currentValue <> defaultDatabaseSQLServer And currentValue <> defaultDatabaseMySQL And currentValue <> defaultDatabasePostgreSQL Then
             Return currentValue                                                                                                           'keep the user defined database
         Else
             Dim defaultDB As String = ""
