@@ -9,6 +9,7 @@ Partial Public Class ExampleForm
         ClientSize = New Size(1000, 700)
         Controls.Add(Tabs)
         AddVisualPage()
+        AddConnectionPage()
     End Sub
 
     Private Function AddPage(Title As String) As TabPage

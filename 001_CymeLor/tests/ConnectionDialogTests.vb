@@ -38,3 +38,79 @@ Public Class DLSQLAuthDialogClassTests
     End Sub
 
 End Class
+
+Public Class DLSQLAuthDialogTests
+
+    Private Shared Function Settings(serverType As SQLLibConnectionSettings.Server_Type_Enum) As SQLLibConnectionSettings
+        Return New SQLLibConnectionSettings With {.Server_Type = serverType, .Server_Address = "127.0.0.1", .Username = "cymelor", .Password = "cymelor",
+            .Authentication_Type = SQLLibConnectionSettings.Authentication_Type_Enum.SQL_Authentication}
+    End Function
+
+    ''' <summary>Shows the dialog on a form, which runs its Load, and hands it to Test.</summary>
+    Private Shared Sub OnForm(dialog As DLSQLAuthDialog, Test As Action)
+        Using form As New Form
+            form.Controls.Add(dialog)
+            form.Show()
+            Application.DoEvents()
+            Test()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ConnectionValidate_SavesTheServerToTheRecentListThatTheNextDialogLoads()
+        Dim dialog As New DLSQLAuthDialog With {.ConnectionSettings = Settings(SQLLibConnectionSettings.Server_Type_Enum.PostgreSQL_Type), .ServerBrowserEnabled = False}
+        Dim reported As New List(Of SqlLib.Connection_Status_Enum)
+        AddHandler dialog.ConnectionTestStatusChanged, Sub(s) reported.Add(s)
+        OnForm(dialog, Sub()
+                           Assert.Equal(SqlLib.Connection_Status_Enum.Status_Success, dialog.ConnectionValidate())
+                           Assert.Equal("Status_Success", String.Join(" ", reported))
+                       End Sub)
+        Dim nextDialog As New DLSQLAuthDialog With {.ServerBrowserEnabled = False}
+        OnForm(nextDialog, Sub() Assert.Contains("127.0.0.1", nextDialog.cboServerName.Items.Cast(Of Object).Select(Function(o) o.ToString).ToList()))
+    End Sub
+
+    <Fact>
+    Public Sub ServerType_ReplacesOnlyADefaultOrEmptyDatabase()
+        Dim dialog As New DLSQLAuthDialog With {.ConnectionSettings = Settings(SQLLibConnectionSettings.Server_Type_Enum.MySQL_Server), .ServerBrowserEnabled = False}
+        OnForm(dialog, Sub()
+                           Assert.Equal("mysql", dialog.cboDatabase.Text)
+                           dialog.ConnectionSettings.Server_Type = SQLLibConnectionSettings.Server_Type_Enum.PostgreSQL_Type
+                           dialog.ApplySettingsToUI()
+                           Assert.Equal("postgres", dialog.cboDatabase.Text)
+                           Assert.Equal(SqlLib.Connection_Status_Enum.Status_Success, dialog.ConnectionValidate())
+                           dialog.cboDatabase.Text = "cymelor_test"
+                           dialog.ConnectionSettings.Server_Type = SQLLibConnectionSettings.Server_Type_Enum.MySQL_Server
+                           dialog.ApplySettingsToUI()
+                           Assert.Equal("cymelor_test", dialog.cboDatabase.Text)
+                       End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AdvancedNetworkScanner_ListsThisMachinesMariaDB()
+        Dim dialog As New DLSQLAuthDialog With {.ConnectionSettings = Settings(SQLLibConnectionSettings.Server_Type_Enum.MySQL_Server), .EnableAdvancedNetworkScanner = True}
+        Dim found As DataTable = Nothing
+        AddHandler dialog.DomainServerListAvailable, Sub(t) found = t
+        OnForm(dialog, Sub()
+                           Dim clock = Stopwatch.StartNew()
+                           While found Is Nothing AndAlso clock.Elapsed.TotalSeconds < 30
+                               Application.DoEvents()
+                               Threading.Thread.Sleep(50)
+                           End While
+                       End Sub)
+        Dim row As DataRow = Assert.Single(found.Rows.Cast(Of DataRow))
+        Assert.Equal("localhost", row("Name"))
+        Assert.Contains("-MariaDB", row("Version").ToString)
+    End Sub
+
+    <Fact>
+    Public Sub TokenButton_PutsTheSettingsOnTheClipboard()
+        Dim dialog As New DLSQLAuthDialog With {.ConnectionSettings = Settings(SQLLibConnectionSettings.Server_Type_Enum.MySQL_Server), .ServerBrowserEnabled = False}
+        OnForm(dialog, Sub()
+                           CType(dialog.Controls.Find("tMain", True)(0), TabControl).SelectedIndex = 1
+                           CType(dialog.Controls.Find("btnGenerateConnectionToken", True)(0), Button).PerformClick()
+                           Dim token As SQLLibConnectionSettings = New SqlLib().DeSerializeSettingsFromBase64(Clipboard.GetText())
+                           Assert.Equal("127.0.0.1 cymelor mysql", token.Server_Address & " " & token.Username & " " & token.Database)
+                       End Sub)
+    End Sub
+
+End Class
