@@ -29,6 +29,16 @@ Public Class DLSQLAuthDialogClassTests
         Assert.Contains("-MariaDB", row("Version").ToString)
     End Sub
 
+    ''' <summary>The scan's rule for a server's greeting: its first run of readable characters, optionally after StartPoint - 1 skipped ones; the text itself when none.</summary>
+    <Theory>
+    <InlineData(vbLf & "##Ab1?x", 1, "Ab1")>
+    <InlineData("n" & vbNullChar & vbNullChar & vbNullChar & vbLf & "5.5.5-10.11-MariaDB" & vbNullChar, 8, "5.5-10.11-MariaDB")>
+    <InlineData("###", 1, "###")>
+    Public Sub StripReadableString_KeepsTheFirstReadableRun(text As String, startPoint As Integer, expected As String)
+        Dim strip = GetType(DLSQLAuthDialogClass).GetMethod("StripReadableString", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Assert.Equal(expected, strip.Invoke(New DLSQLAuthDialogClass(), New Object() {text, startPoint}))
+    End Sub
+
     <Theory>
     <InlineData("TCP/IP", SQLLibConnectionSettings.Server_Protocol_Enum.TCPIP)>
     <InlineData("Named Pipes", SQLLibConnectionSettings.Server_Protocol_Enum.NamedPipes)>
@@ -58,6 +68,7 @@ Public Class DLSQLAuthDialogTests
 
     <Fact>
     Public Sub ConnectionValidate_SavesTheServerToTheRecentListThatTheNextDialogLoads()
+        Call New DLRegistry With {.AppName = "RecentServers"}.SetValue("RecentList", "")
         Dim dialog As New DLSQLAuthDialog With {.ConnectionSettings = Settings(SQLLibConnectionSettings.Server_Type_Enum.PostgreSQL_Type), .ServerBrowserEnabled = False}
         Dim reported As New List(Of SqlLib.Connection_Status_Enum)
         AddHandler dialog.ConnectionTestStatusChanged, Sub(s) reported.Add(s)
