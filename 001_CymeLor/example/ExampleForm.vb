@@ -10,6 +10,7 @@ Partial Public Class ExampleForm
         Controls.Add(Tabs)
         AddVisualPage()
         AddDataPage()
+        AddConnectionPage()
     End Sub
 
     Private Function AddPage(Title As String) As TabPage
