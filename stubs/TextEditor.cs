@@ -88,9 +88,8 @@ namespace ICSharpCode.TextEditor
         internal int Start => Math.Min(Math.Min(Anchor, Offset), document.TextLength);
         internal int Length => Math.Min(Math.Max(Anchor, Offset), document.TextLength) - Start;
 
-        public bool HasSomethingSelected => Length > 0;
+        internal bool HasSomethingSelected => Length > 0;
         public string SelectedText => document.TextContent.Substring(Start, Length);
-        public void ClearSelection() => Anchor = Offset;
     }
 
     public class Caret
@@ -98,9 +97,7 @@ namespace ICSharpCode.TextEditor
         private readonly TextArea area;
         internal Caret(TextArea area) { this.area = area; }
 
-        public int Offset => area.Selection.Offset;
-        public int Line => area.LineOf(Offset);
-        public int Column => Offset - area.Document.LineStarts()[Line];
+        internal int Column => area.Selection.Offset - area.Document.LineStarts()[area.LineOf(area.Selection.Offset)];
 
         /// <summary>Scrolls the caret into view and repaints it.</summary>
         public void UpdateCaretPosition() => area.ScrollToCaret();

@@ -41,7 +41,7 @@ namespace ICSharpCode.TextEditor.Document
             set { text = value ?? ""; OnTextChanged(); }
         }
 
-        public int TextLength => text.Length;
+        internal int TextLength => text.Length;
 
         public HighlightingStrategy HighlightingStrategy
         {
@@ -49,21 +49,21 @@ namespace ICSharpCode.TextEditor.Document
             set { highlighting = value ?? HighlightingStrategy.Plain; Changed?.Invoke(this, EventArgs.Empty); }
         }
 
-        public void Replace(int offset, int length, string newText)
+        internal void Replace(int offset, int length, string newText)
         {
             text = text.Remove(offset, length).Insert(offset, newText ?? "");
             OnTextChanged();
         }
 
         /// <summary>Start offsets of the lines; a line ends at the next "\n" (a "\r" before it is not part of the line).</summary>
-        public List<int> LineStarts()
+        internal List<int> LineStarts()
         {
             var starts = new List<int> { 0 };
             for (int i = text.IndexOf('\n'); i >= 0; i = text.IndexOf('\n', i + 1)) starts.Add(i + 1);
             return starts;
         }
 
-        public int LineLength(List<int> starts, int line)
+        internal int LineLength(List<int> starts, int line)
         {
             int end = line + 1 < starts.Count ? starts[line + 1] - 1 : text.Length;
             if (end > starts[line] && text[end - 1] == '\r') end--;
@@ -118,7 +118,7 @@ namespace ICSharpCode.TextEditor.Document
         public string Name { get; }
 
         /// <summary>Reads a SyntaxDefinition: Span (Begin, End, stopateol), KeyWords (Key word) and Digits of its first RuleSet.</summary>
-        public static HighlightingStrategy Load(string xshdFile)
+        internal static HighlightingStrategy Load(string xshdFile)
         {
             var root = XDocument.Load(xshdFile).Root;
             var mode = new HighlightingStrategy((string)root.Attribute("name"));
@@ -184,7 +184,7 @@ namespace ICSharpCode.TextEditor.Document
         }
 
         /// <summary>Mode name to .xshd file path.</summary>
-        public Dictionary<string, string> Modes { get; } = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+        internal Dictionary<string, string> Modes { get; } = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
     }
 
     public class HighlightingManager
