@@ -48,6 +48,8 @@ Public Class VisualControlsTests
         Dim f As New Form With {.TopLevel = False, .FormBorderStyle = FormBorderStyle.None, .Location = New Point(100, 100), .Size = New Size(500, 300)}
         f.Controls.Add(c)
         Desk.Controls.Add(f)
+        ' The pointer is parked off the hosted form, so no real mouse-over starts a control's animation.
+        Cursor.Position = New Point(999, 699)
         Desk.Show()
         f.Show()
         Application.DoEvents()
