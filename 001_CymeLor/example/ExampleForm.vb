@@ -11,6 +11,7 @@ Partial Public Class ExampleForm
         AddVisualPage()
         AddDataPage()
         AddConnectionPage()
+        AddCatalogPage()
     End Sub
 
     Private Function AddPage(Title As String) As TabPage

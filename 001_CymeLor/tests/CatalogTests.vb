@@ -31,6 +31,10 @@ Public Class CatalogTests
         Return t.Rows.Cast(Of DataRow).Select(Function(r) r(column).ToString).ToList
     End Function
 
+    Private Shared Function Texts(nodes As TreeNodeCollection) As List(Of String)
+        Return nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToList
+    End Function
+
     Private Shared Function Search(text As String, wild As Boolean, ParamArray databases As String()) As SqlLib.StructObjectSearchParameters
         Dim p As New SqlLib.StructObjectSearchParameters With {.SearchString = text, .SearchWildCardSwitch = If(wild, SqlLib.EnumSearchWildCardSwitch.Wildcards, SqlLib.EnumSearchWildCardSwitch.Exact)}
         p.ListOfDatabases.AddRange(databases)
@@ -40,26 +44,24 @@ Public Class CatalogTests
     <Theory>
     <InlineData(ST.MySQL_Server)>
     <InlineData(ST.PostgreSQL_Type)>
-    Public Sub GetTableProperties_DescribesTableColumnsIndexesAndReferences(serverType As ST)
-        Dim l As SqlLib = SqlLibConnectionTests.TestLib(serverType)
-        Assert.True(l.ObjectExists("t6_customers"))
-        Dim ds As DataSet = l.GetTableProperties("dbo.t6_customers")
-        Dim summary As DataRow = ds.Tables(0).Rows(0)
-        Assert.EndsWith(".t6_customers", summary("table_name").ToString)
-        Assert.Equal(3L, CLng(summary("numberofRows")))
-        Assert.Equal(2, summary("NumIndexes"))
-        Assert.Equal(2, summary("referencing_entities"))
-        Assert.True(summary("Total_size_in_k") > 0)
-        Assert.Equal({"id", "name", "note"}, Names(ds.Tables(1), "ColumnName"))
-        Dim nameCol As DataRow = ds.Tables(1).Rows(1)
-        Assert.True(nameCol("DataType").ToString.Contains("varchar") AndAlso nameCol("DataSize") = 40 AndAlso nameCol("is_nullable") = 0)
-        Assert.True(ds.Tables(1).Rows(2)("is_nullable") = 1)
-        Assert.Single(ds.Tables(3).Select("IndexName = 't6_ix_name' AND ColumnName = 'name' AND is_included_column = 0"))
-        Assert.Equal({"t6_order_view (VIEW)", "t6_orders (USER_TABLE)"},
-                     ds.Tables(4).Rows.Cast(Of DataRow).Select(Function(r) r("RefObject").ToString.Split("."c).Last & " (" & r("type_desc").ToString & ")").OrderBy(Function(s) s))
-
-        Assert.False(l.ObjectExists("dbo.t6_missing"))
-        Assert.Equal(0, l.GetTableProperties("dbo.t6_missing").Tables.Count)
+    Public Sub DLTableProperties_ShowsTableOrStaysEmpty(serverType As ST)
+        Using props As New DLTableProperties With {.sqlLibControl = SqlLibConnectionTests.TestLib(serverType), .TableName = "t6_customers"}
+            props.LoadData()
+            Dim nodes As TreeNodeCollection = props.Controls.OfType(Of TreeView).Single.Nodes
+            Assert.EndsWith(".t6_customers", nodes(0).Text)
+            Assert.Equal("3 Row/s", nodes(1).Text)
+            Dim columns As TreeNode = nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "3 Columns")
+            Assert.Equal({"t6_ix_name"}, Texts(columns.Nodes(1).Nodes))
+            Assert.Equal({"name: varchar (40) NOT NULL", "note: varchar (200) NULL"}, Texts(columns.Nodes).Skip(1))
+            Dim indexes As TreeNode = nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "2 Indexes")
+            Assert.Equal({"name"}, Texts(indexes.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text.StartsWith("t6_ix_name, ")).Nodes))
+            Assert.Equal({"t6_order_view (VIEW)", "t6_orders (USER_TABLE)"},
+                         Texts(nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "2 Referencing Objects").Nodes).Select(Function(t) t.Split("."c).Last).OrderBy(Function(t) t, StringComparer.Ordinal))
+        End Using
+        Using props As New DLTableProperties With {.sqlLibControl = SqlLibConnectionTests.TestLib(serverType), .TableName = "t6_missing"}
+            props.LoadData()
+            Assert.Empty(props.Controls.OfType(Of TreeView).Single.Nodes)
+        End Using
     End Sub
 
     <Fact>
@@ -136,6 +138,33 @@ Public Class CatalogTests
             search.GoSearch()
         End Using
         Assert.Equal({"t6_order*: 2 object(s)", "t6_order*: 2 object(s)"}, outcomes)
+    End Sub
+
+    <Theory>
+    <InlineData(DLSqlServerObjectList.TreeFillStyleEnum.TreeFillStyleRegular, "cymelor_test/Tables/public.t6_customers")>
+    <InlineData(DLSqlServerObjectList.TreeFillStyleEnum.TreeFillStyleOnlyExisting, "cymelor_test/Tables/public.t6_customers")>
+    <InlineData(DLSqlServerObjectList.TreeFillStyleEnum.TreeFillStyleSchemaLead, "cymelor_test/Views/public/public.t6_order_view")>
+    Public Sub DLSqlServerObjectList_FillsTreeInEachStyle(style As DLSqlServerObjectList.TreeFillStyleEnum, path As String)
+        Dim list As New DLSqlServerObjectList(SqlLibConnectionTests.TestLib(ST.PostgreSQL_Type)) With {.TreeFillStyle = style, .AllDatabases = False}
+        list.FillObjectList()
+        Using tree As New CymeLor.UserControls.DLTreeViewExtender
+            list.PopulateTreeView(tree)
+            list.PopulateTreeView(tree)
+            Dim node As TreeNode = tree.Nodes(0)
+            For Each part In path.Split("/"c).Skip(1)
+                node = node.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = part)
+            Next
+            Assert.Equal({"cymelor_test", "cymelor_test"}, Texts(tree.Nodes))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FriendlySqlObjectType_NamesTypeGroups()
+        Dim list As New DLSqlServerObjectList
+        Assert.Equal("Functions", list.FriendlySqlObjectType("SQL_TABLE_VALUED_FUNCTION", True))
+        Assert.Equal("Stored Procedure", list.FriendlySqlObjectType("SQL_STORED_PROCEDURE", False))
+        Assert.Equal("Views", list.FriendlySqlObjectType("VIEW", True))
+        Assert.Equal("SEQUENCE_OBJECT", list.FriendlySqlObjectType("SEQUENCE_OBJECT", True))
     End Sub
 
 End Class

@@ -88,7 +88,7 @@ Public Class DLSqlServerObjectList
          ' Clones keep the cached array detached, so the same list can fill several tree views.
          For Each n As TreeNode In ObjectListArray
             If startingNode Is Nothing Then
-               startingNode = tv.Nodes.Add(n.Clone)
+               tv.Nodes.Add(n.Clone)
             Else
                startingNode.Nodes.Add(n.Clone)
             End If
