@@ -62,31 +62,31 @@ Partial Public Class ExampleForm
 
         ' A new DLTableProperties each time, so that a name that does not exist shows an empty one.
         Dim showProperties = Sub()
-                                       For Each old As Control In propsHost.Controls.Cast(Of Control).ToList
-                                           old.Dispose()
-                                       Next
-                                       Dim props As New DLTableProperties With {.Dock = DockStyle.Fill, .sqlLibControl = current(), .TableName = txtTable.Text}
-                                       propsHost.Controls.Add(props)
-                                       props.LoadData()
-                                       For Each tree As TreeView In props.Controls.OfType(Of TreeView)()
-                                           tree.ExpandAll()
-                                           If tree.Nodes.Count > 0 Then tree.Nodes(0).EnsureVisible()
-                                       Next
-                                   End Sub
+                                 For Each old As Control In propsHost.Controls.Cast(Of Control).ToList
+                                     old.Dispose()
+                                 Next
+                                 Dim props As New DLTableProperties With {.Dock = DockStyle.Fill, .sqlLibControl = current(), .TableName = txtTable.Text}
+                                 propsHost.Controls.Add(props)
+                                 props.LoadData()
+                                 For Each tree As TreeView In props.Controls.OfType(Of TreeView)()
+                                     tree.ExpandAll()
+                                     If tree.Nodes.Count > 0 Then tree.Nodes(0).EnsureVisible()
+                                 Next
+                             End Sub
         Dim fillTree = Sub()
-                                      objectTree.Nodes.Clear()
-                                      Dim list As New DLSqlServerObjectList(current()) With {.TreeFillStyle = CType(cboStyle.SelectedIndex, DLSqlServerObjectList.TreeFillStyleEnum), .AllDatabases = chkAll.Checked}
-                                      list.FillObjectList()
-                                      list.PopulateTreeView(objectTree)
-                                      objectTree.ExpandAll()
-                                  End Sub
+                           objectTree.Nodes.Clear()
+                           Dim list As New DLSqlServerObjectList(current()) With {.TreeFillStyle = CType(cboStyle.SelectedIndex, DLSqlServerObjectList.TreeFillStyleEnum), .AllDatabases = chkAll.Checked}
+                           list.FillObjectList()
+                           list.PopulateTreeView(objectTree)
+                           objectTree.ExpandAll()
+                       End Sub
         AddHandler btnProps.Click, Sub() showProperties()
         AddHandler btnFill.Click, Sub() fillTree()
 
         ' The search box asks both servers through one multiplier; each server's outcome is listed below the results.
         Dim mtp As New SQLLibMultiplier(servers.Values.ToArray)
         Dim search As New DLSqlObjectSearch With {.Dock = DockStyle.Top, .Height = 300, .RepositorySqlMultiplierObject = mtp}
-        Dim results As New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False, .RowHeadersVisible = False, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells}
+        Dim results As New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False, .RowHeadersVisible = False}
         searchHost.Controls.AddRange(New Control() {results, search, status})
         AddHandler search.SearchStarting, Sub() status.BeginInvoke(Sub() status.Text = "")
         AddHandler mtp.ServerQueryExecutionResult, Sub(r, s, q, x) status.BeginInvoke(Sub() status.Text &= s.Server_Type.ToString & ": " & r.ToString & ", " & x & vbCrLf)
