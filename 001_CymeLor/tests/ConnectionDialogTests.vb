@@ -2,20 +2,20 @@ Imports GalteZa
 
 Public Class DLSQLAuthDialogClassTests
 
-    Private Shared Function TestClass(password As String) As DLSQLAuthDialogClass
-        Return New DLSQLAuthDialogClass With {.ConnectionSettings = New SQLLibConnectionSettings With {
-            .Server_Type = SQLLibConnectionSettings.Server_Type_Enum.MySQL_Server, .Server_Address = "127.0.0.1",
-            .Username = "cymelor", .Password = password, .Authentication_Type = SQLLibConnectionSettings.Authentication_Type_Enum.SQL_Authentication}}
-    End Function
-
     <Fact>
     Public Sub ConnectionValidate_ReportsTheResultAndRetriesAFastFailureOnce()
-        For Each c In {(Password:="cymelor", Expected:=SqlLib.Connection_Status_Enum.Status_Success, Attempts:=1),
-                       (Password:="wrong", Expected:=SqlLib.Connection_Status_Enum.Failed, Attempts:=2)}
-            Dim dialog As DLSQLAuthDialogClass = TestClass(c.Password)
-            Dim attempts As Integer = 0, reported As New List(Of SqlLib.Connection_Status_Enum)
-            AddHandler dialog.SqllibConnection.ConnectionStatusChanged, Sub(s) If s = SqlLib.Connection_Status_Enum.Status_Connecting Then attempts += 1
-            AddHandler dialog.ConnectionTestStatusChanged, Sub(s) reported.Add(s)
+        Dim dialog As New DLSQLAuthDialogClass With {.ConnectionSettings = New SQLLibConnectionSettings With {
+            .Server_Type = SQLLibConnectionSettings.Server_Type_Enum.MySQL_Server, .Server_Address = "127.0.0.1",
+            .Username = "cymelor", .Password = "cymelor", .Authentication_Type = SQLLibConnectionSettings.Authentication_Type_Enum.SQL_Authentication}}
+        Dim attempts As Integer, reported As New List(Of SqlLib.Connection_Status_Enum)
+        AddHandler dialog.SqllibConnection.ConnectionStatusChanged, Sub(s) If s = SqlLib.Connection_Status_Enum.Status_Connecting Then attempts += 1
+        AddHandler dialog.ConnectionTestStatusChanged, Sub(s) reported.Add(s)
+        ' Nothing listens on port 1 here, so that connection is refused at once.
+        For Each c In {(Port:=0, Expected:=SqlLib.Connection_Status_Enum.Status_Success, Attempts:=1),
+                       (Port:=1, Expected:=SqlLib.Connection_Status_Enum.Failed, Attempts:=2)}
+            dialog.ConnectionSettings.Server_Port = c.Port
+            attempts = 0
+            reported.Clear()
             Assert.Equal(c.Expected, dialog.ConnectionValidate())
             Assert.Equal(c.Expected.ToString, String.Join(" ", reported))
             Assert.Equal(c.Attempts, attempts)
@@ -99,15 +99,12 @@ Public Class DLSQLAuthDialogTests
     <Fact>
     Public Sub AdvancedNetworkScanner_ListsThisMachinesMariaDB()
         Dim dialog As New DLSQLAuthDialog With {.ConnectionSettings = Settings(SQLLibConnectionSettings.Server_Type_Enum.MySQL_Server), .EnableAdvancedNetworkScanner = True}
-        Dim found As DataTable = Nothing
-        AddHandler dialog.DomainServerListAvailable, Sub(t) found = t
-        OnForm(dialog, Sub()
-                           Dim clock = Stopwatch.StartNew()
-                           While found Is Nothing AndAlso clock.Elapsed.TotalSeconds < 30
-                               Application.DoEvents()
-                               Threading.Thread.Sleep(50)
-                           End While
-                       End Sub)
+        Dim found As DataTable = Nothing, scanned As New Threading.ManualResetEventSlim
+        AddHandler dialog.DomainServerListAvailable, Sub(t)
+                                                         found = t
+                                                         scanned.Set()
+                                                     End Sub
+        OnForm(dialog, Sub() Assert.True(scanned.Wait(30000)))
         Dim row As DataRow = Assert.Single(found.Rows.Cast(Of DataRow))
         Assert.Equal("localhost", row("Name"))
         Assert.Contains("-MariaDB", row("Version").ToString)

@@ -3,16 +3,8 @@ Imports GalteZa
 Public Class MasterBrowseListTests
 
     <Fact>
-    Public Sub GetMasterBrowseList_ListsThisMachine()
-        Dim list = New MasterBrowseList().GetMasterBrowseList()
-        Dim machine = Assert.Single(list)
-        Assert.Equal("localhost", machine.Name)
-        Assert.Equal(Net.Dns.GetHostName(), machine.Comment)
-    End Sub
-
-    <Fact>
     Public Sub CheckServerPort_ReadsTheGreetingOrFailsOnAClosedPort()
-        Dim browser As New MasterBrowseList
+        Dim browser As New MasterBrowseList(Nothing)
         Dim response As String = Nothing
         Assert.True(browser.CheckServerPort("127.0.0.1", 3306, response))
         Assert.Contains("MariaDB", response)

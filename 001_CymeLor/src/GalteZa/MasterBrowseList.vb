@@ -47,9 +47,9 @@ Namespace GalteZa
         Private ReadOnly MyLogger As DLLogger
 
         ''' <summary>Milliseconds that CheckServerPort waits for the connection and again for the greeting.</summary>
-        Public Property ProbeTimeout As Integer = 2000
+        Private Const ProbeTimeout As Integer = 2000
 
-        Public Sub New(Optional Logger As DLLogger = Nothing)
+        Public Sub New(Logger As DLLogger)
             MyLogger = Logger
         End Sub
 
