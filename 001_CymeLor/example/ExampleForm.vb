@@ -9,6 +9,7 @@ Partial Public Class ExampleForm
         ClientSize = New Size(1000, 700)
         Controls.Add(Tabs)
         AddVisualPage()
+        AddDataPage()
         AddConnectionPage()
     End Sub
 
