@@ -81,6 +81,23 @@ namespace SSQZConsole.Tests
         }
 
         [Fact]
+        public void BatchExport_ListsTablesWithTSql_SoOtherServersEndInTheLog()
+        {
+            string dir = Path.GetDirectoryName(TestDb.TempFile("x"));
+            string log = new DLLogger("SSQZConsole").logFilename;
+            long logStart = File.Exists(log) ? new FileInfo(log).Length : 0;
+
+            string output = StartTests.RunConsole(new StringReader(""), "action=export", "batchprocess=true", "batchtableincludestring=t3_%",
+                "exportfile=" + dir + "/%%tablename", "exportserverconnectionobject=" + TestDb.Lib(MySql).SerializeSettingsAsBase64String());
+
+            Assert.DoesNotContain("Data Export Started", output);
+            Assert.Empty(Directory.GetFiles(dir));
+            string logged = File.ReadAllText(log).Substring((int)logStart);
+            Assert.Contains("[HandleCommandLineArgs]", logged);
+            Assert.Contains("syntax", logged);
+        }
+
+        [Fact]
         public void Import_Failures_EndInTheirOwnMessage()
         {
             string token = TestDb.Lib(MySql).SerializeSettingsAsBase64String();
