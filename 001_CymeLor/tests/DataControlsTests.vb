@@ -95,6 +95,34 @@ Public Class DLTreeViewExtenderTests
         Assert.False(tree.Nodes(0).Nodes(0).Checked)
     End Sub
 
+    <Fact>
+    Public Sub Drag_HoldTimerStopsOnLeave_HoverFollowsTheCursor_DropReleasesTheNode()
+        Dim tree = NewTree()
+        Dim flags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+        Dim field = Function(name As String) GetType(DLTreeViewExtender).GetField(name, flags)
+        Dim raise = Sub(name As String, e As EventArgs) GetType(TreeView).GetMethod(name, flags).Invoke(tree, {e})
+        Dim screenPointOf = Function(n As TreeNode) tree.PointToScreen(New Point(n.Bounds.X + 2, n.Bounds.Y + 2))
+
+        Dim p As Point = tree.PointToClient(screenPointOf(tree.Nodes(0)))
+        raise("OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0))
+        Dim holdTimer As Timer = CType(field("__swTimer").GetValue(tree), Timer) ' a WithEvents field keeps its value under a second underscore
+        Assert.True(holdTimer.Enabled)
+        raise("OnMouseLeave", EventArgs.Empty)
+        Assert.False(holdTimer.Enabled)
+
+        raise("OnNodeMouseHover", New TreeNodeMouseHoverEventArgs(tree.Nodes(0)))
+        Assert.Same(tree.Nodes(0), field("_HoverNode").GetValue(tree))
+        Dim target As Point = screenPointOf(tree.Nodes(1))
+        raise("OnDragOver", New DragEventArgs(Nothing, 0, target.X, target.Y, DragDropEffects.All, DragDropEffects.None))
+        Assert.Same(tree.Nodes(1), field("_HoverNode").GetValue(tree))
+
+        field("_DraggedNode").SetValue(tree, tree.Nodes(0))
+        tree.Nodes(0).BackColor = Color.Yellow
+        raise("OnDragDrop", New DragEventArgs(Nothing, 0, target.X, target.Y, DragDropEffects.All, DragDropEffects.Move))
+        Assert.Null(field("_DraggedNode").GetValue(tree))
+        Assert.Equal(Color.White, tree.Nodes(0).BackColor)
+    End Sub
+
 End Class
 
 Public Class DLDataGridViewExtenderTests

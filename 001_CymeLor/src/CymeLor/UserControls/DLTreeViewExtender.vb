@@ -170,7 +170,7 @@ Public Class DLTreeViewExtender
     End Sub
 
     Private Sub DLTreeViewExtender_DragDrop(sender As Object, e As DragEventArgs) Handles Me.DragDrop
-        Dim xHoverNode As TreeNode = Me.GetNodeAt(e.X, e.Y)
+        Dim xHoverNode As TreeNode = Me.GetNodeAt(PointToClient(New Point(e.X, e.Y)))
         ' Falls back to the last node tracked as hovered when no node lies at the drop point.
         If (xHoverNode Is Nothing) Then
             xHoverNode = _HoverNode
@@ -187,7 +187,7 @@ Public Class DLTreeViewExtender
     End Sub
 
     Private Sub DLTreeViewExtender_DragEnter(sender As Object, e As DragEventArgs) Handles Me.DragEnter
-        Dim xHoverNode As TreeNode = Me.GetNodeAt(e.X, e.Y)
+        Dim xHoverNode As TreeNode = Me.GetNodeAt(PointToClient(New Point(e.X, e.Y)))
         ' Only replaces an existing hover node; while _HoverNode is Nothing it stays Nothing here.
         ' DragEnter compares FullPath, while DragOver compares Name.
         If Not (xHoverNode Is Nothing) And Not (_HoverNode Is Nothing) Then
@@ -198,7 +198,7 @@ Public Class DLTreeViewExtender
     End Sub
 
     Private Sub DLTreeViewExtender_DragOver(sender As Object, e As DragEventArgs) Handles Me.DragOver
-        Dim xHoverNode As TreeNode = Me.GetNodeAt(e.X, e.Y)
+        Dim xHoverNode As TreeNode = Me.GetNodeAt(PointToClient(New Point(e.X, e.Y)))
 
         If Not (xHoverNode Is Nothing) And Not (_HoverNode Is Nothing) Then
             If Not (_HoverNode.Name = xHoverNode.Name) Then
@@ -679,7 +679,7 @@ Public Class DLTreeViewExtender
         _AnimatedNodes = New List(Of NodeAnimationStruct)
     End Sub
 
-    Private Sub DLTreeViewExtender_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub DLTreeViewExtender_MouseLeave(sender As Object, e As EventArgs) Handles Me.MouseLeave
         TimerTickEnd()
     End Sub
     Private Sub InitializeComponent()
@@ -724,7 +724,7 @@ Public Class DLTreeViewExtender
     Private Sub DLTreeViewExtender_MouseUp(sender As Object, e As MouseEventArgs) Handles Me.MouseUp
         TimerTickEnd()
     End Sub
-    Private Sub DLTreeViewExtender_NodeMouseHover(sender As Object, e As TreeNodeMouseHoverEventArgs)
+    Private Sub DLTreeViewExtender_NodeMouseHover(sender As Object, e As TreeNodeMouseHoverEventArgs) Handles Me.NodeMouseHover
         Try
 
             If Not e.Node Is Nothing Then
