@@ -4,9 +4,9 @@ Public Class DLSQLAuthDialogClassTests
 
     <Fact>
     Public Sub ConnectionValidate_ReportsTheResultAndRetriesAFastFailureOnce()
-        Dim dialog As New DLSQLAuthDialogClass With {.ConnectionSettings = New SQLLibConnectionSettings With {
-            .Server_Type = SQLLibConnectionSettings.Server_Type_Enum.MySQL_Server, .Server_Address = "127.0.0.1",
-            .Username = "cymelor", .Password = "cymelor", .Authentication_Type = SQLLibConnectionSettings.Authentication_Type_Enum.SQL_Authentication}}
+        Dim settings As SQLLibConnectionSettings = SqlLibConnectionTests.TestLib(SQLLibConnectionSettings.Server_Type_Enum.MySQL_Server).Settings
+        settings.Database = ""
+        Dim dialog As New DLSQLAuthDialogClass With {.ConnectionSettings = settings}
         Dim attempts As Integer, reported As New List(Of SqlLib.Connection_Status_Enum)
         AddHandler dialog.SqllibConnection.ConnectionStatusChanged, Sub(s) If s = SqlLib.Connection_Status_Enum.Status_Connecting Then attempts += 1
         AddHandler dialog.ConnectionTestStatusChanged, Sub(s) reported.Add(s)
@@ -51,9 +51,11 @@ End Class
 
 Public Class DLSQLAuthDialogTests
 
+    ''' <summary>The test server's settings with no database, so that the dialog picks the server type's default.</summary>
     Private Shared Function Settings(serverType As SQLLibConnectionSettings.Server_Type_Enum) As SQLLibConnectionSettings
-        Return New SQLLibConnectionSettings With {.Server_Type = serverType, .Server_Address = "127.0.0.1", .Username = "cymelor", .Password = "cymelor",
-            .Authentication_Type = SQLLibConnectionSettings.Authentication_Type_Enum.SQL_Authentication}
+        Dim s As SQLLibConnectionSettings = SqlLibConnectionTests.TestLib(serverType).Settings
+        s.Database = ""
+        Return s
     End Function
 
     ''' <summary>Shows the dialog on a form, which runs its Load, and hands it to Test.</summary>
