@@ -136,4 +136,17 @@ Public Class DLGradientLabel
     Public Sub New()
         InitializeComponent()
     End Sub
+
+    ' The docked inner control covers this one, so its mouse events are raised as this control's own.
+    Private Sub GradientAnimation1_MouseDown(sender As Object, e As MouseEventArgs) Handles GradientAnimation1.MouseDown
+        OnMouseDown(e)
+    End Sub
+
+    Private Sub GradientAnimation1_MouseMove(sender As Object, e As MouseEventArgs) Handles GradientAnimation1.MouseMove
+        OnMouseMove(e)
+    End Sub
+
+    Private Sub GradientAnimation1_MouseUp(sender As Object, e As MouseEventArgs) Handles GradientAnimation1.MouseUp
+        OnMouseUp(e)
+    End Sub
 End Class

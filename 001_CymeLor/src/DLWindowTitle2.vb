@@ -89,6 +89,32 @@ Public Class DLWindowTitle2
 
     End Sub
 
+    Private Sub DlGradientLabel1_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles DlGradientLabel1.MouseDown, Me.MouseDown
+        _mouseDown = e.Button = MouseButtons.Left
+        _downX = e.X
+        _downY = e.Y
+    End Sub
+
+    Private Sub DlGradientLabel1_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles DlGradientLabel1.MouseUp, Me.MouseUp
+        _mouseDown = False
+    End Sub
+
+    Private Sub DlAlphaButtonMin_ButtonClick(sender As Object, e As MouseEventArgs) Handles DlAlphaButtonMin.ButtonClick
+        If Not IsDockingWindow Then ParentForm.WindowState = FormWindowState.Minimized
+    End Sub
+
+    Private Sub DlAlphaButtonMax_ButtonClick(sender As Object, e As MouseEventArgs) Handles DlAlphaButtonMax.ButtonClick
+        If Not IsDockingWindow Then ParentForm.WindowState = If(ParentForm.WindowState = FormWindowState.Maximized, FormWindowState.Normal, FormWindowState.Maximized)
+    End Sub
+
+    Private Sub DlAlphaButtonClose_ButtonClick(sender As Object, e As MouseEventArgs) Handles DlAlphaButtonClose.ButtonClick
+        If Not IsDockingWindow Then
+            ParentForm.Close()
+        Else
+            Parent.Visible = False
+        End If
+    End Sub
+
     Private Sub DlGradientLabel1_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs) Handles DlGradientLabel1.MouseMove, Me.MouseMove
         If Moveable Then
             _MoveWindow(e)

@@ -104,6 +104,34 @@ Public Class VisualControlsTests
     End Sub
 
     <Fact>
+    Public Sub WindowTitle2_CaptionDragMovesItsForm()
+        Dim t As New DLWindowTitle2 With {.Width = 400}
+        Dim f As Form = Host(t)
+        Dim caption As Control = Part(Of Control)(Part(Of DLGradientLabel)(t, "DlGradientLabel1"), "GradientAnimation1")
+        Raise(caption, "OnMouseDown", Mouse(40, 10))
+        Raise(caption, "OnMouseMove", Mouse(46, 8))
+        Raise(caption, "OnMouseUp", Mouse(46, 8))
+        Raise(caption, "OnMouseMove", Mouse(90, 90))
+        Assert.Equal(New Point(106, 98), f.Location)
+    End Sub
+
+    <Fact>
+    Public Sub WindowTitle2_ButtonsMinimiseMaximiseRestoreAndCloseItsForm()
+        Dim t As New DLWindowTitle2 With {.Width = 400}
+        Dim f As Form = Host(t)
+        Click(Part(Of DLAlphaButton)(t, "DlAlphaButtonMax"))
+        Assert.Equal(FormWindowState.Maximized, f.WindowState)
+        Click(Part(Of DLAlphaButton)(t, "DlAlphaButtonMax"))
+        Assert.Equal(FormWindowState.Normal, f.WindowState)
+        Click(Part(Of DLAlphaButton)(t, "DlAlphaButtonMin"))
+        Assert.Equal(FormWindowState.Minimized, f.WindowState)
+        Dim closed As Boolean = False
+        AddHandler f.FormClosed, Sub() closed = True
+        Click(Part(Of DLAlphaButton)(t, "DlAlphaButtonClose"))
+        Assert.True(closed)
+    End Sub
+
+    <Fact>
     Public Sub WindowTitle_CaptionImageClickOpensTheWindowMenu()
         Dim menu As New ContextMenuStrip
         menu.Items.Add("Item")
