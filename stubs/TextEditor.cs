@@ -348,6 +348,9 @@ namespace ICSharpCode.TextEditor
             return base.IsInputKey(keyData);
         }
 
+        // A focused text area takes every typed character, before the form offers it to mnemonics.
+        protected override bool IsInputChar(char charCode) => true;
+
         protected override void OnKeyDown(KeyEventArgs e)
         {
             base.OnKeyDown(e);

@@ -81,6 +81,14 @@ Public Class DLTreeViewExtenderTests
     End Sub
 
     <Fact>
+    Public Sub RemoveAllByNameRemovesANestedNode()
+        Dim tree = NewTree()
+        Assert.True(tree.RemoveAllByName("Order line"))
+        Assert.Empty(tree.Nodes(1).Nodes(0).Nodes)
+        Assert.Equal(2, tree.Nodes.Count)
+    End Sub
+
+    <Fact>
     Public Sub CheckingANodeChecksItsWholeBranch()
         Dim tree = NewTree()
         tree.CheckAllChildren = True

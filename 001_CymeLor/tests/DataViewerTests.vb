@@ -70,6 +70,20 @@ Public Class DLSQLEditorTests
         Assert.Equal("select ", ed.SelectedText)
     End Sub
 
+    <Fact>
+    Public Sub TypedCharactersReachTheTextBeforeTheFormsMnemonics()
+        Dim ed = NewEditor("")
+        Dim clicked As Boolean = False
+        Dim mnemonic As New Button With {.Text = "Encr&ypt", .Dock = DockStyle.Bottom}
+        AddHandler mnemonic.Click, Sub() clicked = True
+        ed.FindForm.Controls.Add(mnemonic)
+        Dim textArea As Control = Area(ed).ActiveTextAreaControl.TextArea
+        textArea.Focus()
+        Dim m As Message = Message.Create(textArea.Handle, &H102, New IntPtr(AscW("y"c)), IntPtr.Zero)
+        Assert.False(textArea.PreProcessMessage(m))
+        Assert.False(clicked)
+    End Sub
+
 End Class
 
 Public Class DLTableViewerTests
@@ -101,6 +115,16 @@ Public Class DLTableViewerTests
         Assert.Equal({"O'Neil,0", "O'Neil,2"}, Rows(viewer))
         ClickMenu(viewer, "Remove Filter")
         Assert.Equal(3, Rows(viewer).Length)
+    End Sub
+
+    <Fact>
+    Public Sub AFailedStatementReturnsFalseSoTheHostShowsItsOwnTable()
+        Dim own As New DataTable
+        own.Columns.Add("n", GetType(Integer))
+        own.Rows.Add(7)
+        Dim viewer = Show(New DLTableViewer With {.SqlLibConnection = SqlLibConnectionTests.TestLib(SQLLibConnectionSettings.Server_Type_Enum.MySQL_Server), .SqlStatement = "SELECT * FROM t5_no_such_table"})
+        If Not viewer.ShowTable() Then viewer.ShowTable(own)
+        Assert.Equal({"7"}, Rows(viewer))
     End Sub
 
     <Theory>

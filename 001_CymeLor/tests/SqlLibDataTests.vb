@@ -40,8 +40,8 @@ Public Class SqlLibDataTests
         Dim t As DataTable = lib1.OpenDataTable("SELECT @v AS v", "named", -1, False, New Dictionary(Of String, Object) From {{"v", 5}})
         Assert.Equal("named", t.TableName)
         Assert.Equal(5L, CLng(t.Rows(0)("v")))
-        Assert.Null(lib1.OpenDataTable("SELECT * FROM t3_no_such_table", "", -1, False, Nothing, False))
-        Assert.ThrowsAny(Of Exception)(Function() lib1.OpenDataTable("SELECT * FROM t3_no_such_table"))
+        Assert.Null(lib1.OpenDataTable("SELECT * FROM t3_no_such_table", "", -1, False, Nothing, True))
+        Assert.ThrowsAny(Of Exception)(Function() lib1.OpenDataTable("SELECT * FROM t3_no_such_table", "", -1, False, Nothing, False))
         Assert.ThrowsAny(Of Exception)(Function() lib1.OpenDataTableAsync("SELECT * FROM t3_no_such_table"))
         Assert.Equal(1, lib1.OpenDataTableAsync("SELECT 1 AS a").Rows.Count)
     End Sub

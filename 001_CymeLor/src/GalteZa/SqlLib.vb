@@ -155,9 +155,9 @@ Namespace GalteZa
 
         ''' <summary>
         ''' The rows of Query, named TableName when one is given; a CommandTimeout below 0 keeps the provider's default of 30 seconds.
-        ''' A failure is logged, and shown in a message box when ShowErrors; it is rethrown when ThrowErrors, else Nothing is returned.
+        ''' A failure is logged, and shown in a message box when ShowErrors; it is rethrown, unless ReturnNothingOnError, which returns Nothing instead.
         ''' </summary>
-        Public Function OpenDataTable(Query As String, Optional TableName As String = "", Optional CommandTimeout As Integer = -1, Optional ShowErrors As Boolean = False, Optional Parameters As IDictionary(Of String, Object) = Nothing, Optional ThrowErrors As Boolean = True) As DataTable
+        Public Function OpenDataTable(Query As String, Optional TableName As String = "", Optional CommandTimeout As Integer = -1, Optional ShowErrors As Boolean = False, Optional Parameters As IDictionary(Of String, Object) = Nothing, Optional ReturnNothingOnError As Boolean = False) As DataTable
             Try
                 Dim t As DataTable = QueryDataTable(Query, Parameters, If(CommandTimeout < 0, 30, CommandTimeout))
                 If Not String.IsNullOrEmpty(TableName) Then t.TableName = TableName
@@ -165,7 +165,7 @@ Namespace GalteZa
             Catch ex As Exception
                 WriteToLog("OpenDataTable failed: " & ex.Message, DLLogger.LogSeverity_Enum.ERROR)
                 If ShowErrors Then MessageBox.Show(ex.Message, "SqlLib", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                If ThrowErrors Then Throw
+                If Not ReturnNothingOnError Then Throw
                 Return Nothing
             End Try
         End Function

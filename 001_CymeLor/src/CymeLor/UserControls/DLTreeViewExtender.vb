@@ -649,7 +649,7 @@ Public Class DLTreeViewExtender
             ' is also selected, and HighlightedNodes is cleared.
             TNC = FindAll(sNodeName, False, True, True, True, Nothing, False, True, True, True, True, True, False, True)
             For i As Integer = 0 To TNC.Count - 1
-                Me.Nodes.Remove(TNC.Item(i))
+                TNC.Item(i).Remove()
             Next
             Return True
         Catch Ex As Exception
