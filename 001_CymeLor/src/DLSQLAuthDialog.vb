@@ -761,7 +761,7 @@ Partial Public Class DLSQLAuthDialog
             If DT_Servers IsNot Nothing Then
                 For i = 0 To DT_Servers.Rows.Count - 1
                     With DT_Servers.Rows(i)
-                        oldItem = lvServers.Items.Add(.Item(0))                          'Add A Server to the list, set the name
+                        oldItem = DLSQLAuthDialogClass.AddServerItem(lvServers, DT_Servers.Rows(i))
 
 
                         'figure out SQL Server version and put in the appropriate group
@@ -811,18 +811,6 @@ Partial Public Class DLSQLAuthDialog
                         End Select
 
                         oldItem.ImageKey = "Database1"
-
-                        ' The Version column shows the full version text, and "Unknown" when it is
-                        ' empty. This text is separate from the two-character key used for
-                        ' grouping.
-                        sVersion = .Item("Version").ToString
-
-                        If (sVersion = "") Then
-                            sVersion = "Unknown"
-                        End If
-
-                        oldItem.SubItems.Add(sVersion)
-                        '-----------------------------------------------
                     End With
                 Next
             End If

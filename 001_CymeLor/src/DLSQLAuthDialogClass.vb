@@ -69,9 +69,29 @@ Public Class DLSQLAuthDialogClass
 		End Set
 	End Property
 
+	''' <summary>
+	''' Fills lvServers with the servers of the scan, once it has finished: an item a server with its version or
+	''' greeting. Without bClearExisting, a list that already has items is left as is.
+	''' </summary>
 	Sub fillDomainServersList(lvServers As System.Windows.Forms.ListView, Optional bClearExisting As Boolean = False)
-
+		If lvServers.Items.Count > 0 Then
+			If Not bClearExisting Then Exit Sub
+			lvServers.Items.Clear()
+		End If
+		While Not IsReady
+			Application.DoEvents()
+		End While
+		If DT_Servers Is Nothing Then Exit Sub
+		For Each server As DataRow In DT_Servers.Rows
+			AddServerItem(lvServers, server)
+		Next
 	End Sub
+
+	''' <summary>Adds a server's row to lvServers: its name, and its version, "Unknown" without one.</summary>
+	Friend Shared Function AddServerItem(lvServers As System.Windows.Forms.ListView, server As DataRow) As ListViewItem
+		AddServerItem = lvServers.Items.Add(server(0))
+		AddServerItem.SubItems.Add(If(server("Version").ToString = "", "Unknown", server("Version").ToString))
+	End Function
 
 
 	''' <summary>

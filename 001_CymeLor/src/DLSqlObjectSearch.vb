@@ -157,6 +157,10 @@ Public Class DLSqlObjectSearch
         End If
     End Sub
 
+    Private Sub RadioButtonDatabasesSpecific_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButtonDatabasesSpecific.CheckedChanged
+        txtSpecificDatabase.Enabled = RadioButtonDatabasesSpecific.Checked
+    End Sub
+
     Private Sub mtp_ServerQueryExecutionResult(QueryExecutionResult As SqlLib.QueryExecutionResultEnum, ServerDetails As SQLLibConnectionSettings, QueryText As String, ExtraInfo As String) Handles mtp.ServerQueryExecutionResult
 
     End Sub

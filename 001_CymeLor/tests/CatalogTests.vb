@@ -1,7 +1,7 @@
 Imports GalteZa
 Imports ST = GalteZa.SQLLibConnectionSettings.Server_Type_Enum
 
-''' <summary>Two customers tables with an index, an orders table referencing them with a foreign key, and a view, on each server.</summary>
+''' <summary>Two customers tables with an index, an orders table referencing them with a foreign key, and a view, on each server; only MariaDB's statistics are refreshed, so PostgreSQL's customers were never analysed.</summary>
 Public Class CatalogFixture
 
     Public Sub New()
@@ -16,7 +16,7 @@ Public Class CatalogFixture
                            "CREATE VIEW t6_order_view AS SELECT o.id, c.name FROM t6_orders o JOIN t6_customers c ON c.id = o.customer_id",
                            "INSERT INTO t6_customers VALUES (1, 'a', NULL), (2, 'b', 'x'), (3, 'c', NULL)",
                            "INSERT INTO t6_orders VALUES (1, 1, 5), (2, 2, 7)",
-                           If(pg, "ANALYZE t6_customers", "ANALYZE TABLE t6_customers")}
+                           If(pg, "SELECT 1", "ANALYZE TABLE t6_customers")}
                 l.QueryDataTable(q)
             Next
         Next
@@ -156,6 +156,38 @@ Public Class CatalogTests
             Next
             Assert.Equal({"cymelor_test", "cymelor_test"}, Texts(tree.Nodes))
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub DLSqlServerObjectList_ForcedRefreshRefillsTheNodeInPlace()
+        Dim list As New DLSqlServerObjectList(SqlLibConnectionTests.TestLib(ST.PostgreSQL_Type)) With {.AllDatabases = False}
+        list.FillObjectList()
+        Using tree As New CymeLor.UserControls.DLTreeViewExtender
+            Dim server As TreeNode = tree.Nodes.Add("server")
+            list.PopulateTreeView(tree, server)
+            list.PopulateTreeView(tree, server, True)
+            Assert.Same(server, Assert.Single(tree.Nodes.Cast(Of TreeNode)))
+            Assert.Equal({"cymelor_test"}, Texts(server.Nodes))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DLSqlObjectSearch_SpecificDatabaseIsTypedWhileItsOptionIsChecked()
+        Dim mtp As New SQLLibMultiplier(SqlLibConnectionTests.TestLib(ST.MySQL_Server))
+        Dim outcomes As New Collections.Concurrent.ConcurrentBag(Of String)
+        AddHandler mtp.ServerQueryExecutionResult, Sub(r, s, q, x) outcomes.Add(q & ": " & x)
+        Using search As New DLSqlObjectSearch With {.RepositorySqlMultiplierObject = mtp}
+            Dim specific As RadioButton = search.Controls.Find("RadioButtonDatabasesSpecific", True)(0)
+            Dim database As Control = search.Controls.Find("txtSpecificDatabase", True)(0)
+            specific.Checked = True
+            Assert.True(database.Enabled)
+            database.Text = "cymelor_test"
+            search.Controls.Find("txtSearch", True)(0).Text = "t6_orders"
+            search.GoSearch()
+            DirectCast(search.Controls.Find("RadioButtonDatabasesAll", True)(0), RadioButton).Checked = True
+            Assert.False(database.Enabled)
+        End Using
+        Assert.Equal({"t6_orders: 1 object(s)"}, outcomes)
     End Sub
 
     <Fact>

@@ -29,6 +29,20 @@ Public Class DLSQLAuthDialogClassTests
         Assert.Contains("-MariaDB", row("Version").ToString)
     End Sub
 
+    <Fact>
+    Public Sub ServerListRefresh_FillsTheHostsListViewWithThisMachinesMariaDB()
+        Dim dialog As New DLSQLAuthDialogClass With {.ConnectionSettings = SqlLibConnectionTests.TestLib(SQLLibConnectionSettings.Server_Type_Enum.MySQL_Server).Settings, .ServerList_ListView = New ListView}
+        ' The scan that the constructor starts has to end before a refresh is taken.
+        Dim scan As ComponentModel.BackgroundWorker = GetType(DLSQLAuthDialogClass).GetProperty("Thread_ServerList", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog)
+        While scan.IsBusy
+            Application.DoEvents()
+        End While
+        dialog.ServerListRefresh()
+        Dim item As ListViewItem = Assert.Single(dialog.ServerList_ListView.Items.Cast(Of ListViewItem))
+        Assert.Equal("localhost", item.Text)
+        Assert.Contains("-MariaDB", item.SubItems(1).Text)
+    End Sub
+
     ''' <summary>The scan's rule for a server's greeting: its first run of readable characters, optionally after StartPoint - 1 skipped ones; the text itself when none.</summary>
     <Theory>
     <InlineData(vbLf & "##Ab1?x", 1, "Ab1")>
@@ -80,6 +94,18 @@ Public Class DLSQLAuthDialogTests
                        End Sub)
         Dim nextDialog As New DLSQLAuthDialog With {.ServerBrowserEnabled = False}
         OnForm(nextDialog, Sub() Assert.Contains("127.0.0.1", nextDialog.cboServerName.Items.Cast(Of Object).Select(Function(o) o.ToString).ToList()))
+    End Sub
+
+    <Fact>
+    Public Sub RemovingTheOnlyRecentServerLeavesItOutOfTheNextDialog()
+        Call New DLRegistry With {.AppName = "RecentServers", .autoCreatePath = True}.SetValue("RecentList", "t6-only-server")
+        Dim dialog As New DLSQLAuthDialog With {.ServerBrowserEnabled = False}
+        OnForm(dialog, Sub()
+                           dialog.cboServerName.Text = "t6-only-server"
+                           dialog.cboServerName.ContextMenuStrip.Items(0).PerformClick()
+                       End Sub)
+        Dim nextDialog As New DLSQLAuthDialog With {.ServerBrowserEnabled = False}
+        OnForm(nextDialog, Sub() Assert.DoesNotContain("t6-only-server", nextDialog.cboServerName.Items.Cast(Of Object).Select(Function(o) o.ToString)))
     End Sub
 
     <Fact>

@@ -31,6 +31,7 @@ Namespace GalteZa
             Return DefaultValue
         End Function
 
+        ''' <summary>Stores the value; Nothing removes it.</summary>
         Public Function SetValue(Name As String, Value As Object, Optional Kind As RegistryValueKind = RegistryValueKind.String) As Boolean
             Try
                 Using key As RegistryKey = If(autoCreatePath, Registry.CurrentUser.CreateSubKey(KeyPath), Registry.CurrentUser.OpenSubKey(KeyPath, True))
@@ -38,7 +39,11 @@ Namespace GalteZa
                         Log("SetValue " & Name & ": " & KeyPath & " does not exist")
                         Return False
                     End If
-                    key.SetValue(Name, Value, Kind)
+                    If Value Is Nothing Then
+                        key.DeleteValue(Name, False)
+                    Else
+                        key.SetValue(Name, Value, Kind)
+                    End If
                 End Using
                 Return True
             Catch ex As Exception

@@ -81,7 +81,7 @@ Public Class DLSqlServerObjectList
       End If
 
       If ForceRefresh = True And startingNode IsNot Nothing Then
-         startingNode.Remove()
+         startingNode.Nodes.Clear()
       End If
 
       If ObjectListArray.Count > 0 Then

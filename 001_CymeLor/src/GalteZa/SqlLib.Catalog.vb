@@ -88,7 +88,7 @@ Namespace GalteZa
                 Case SQLLibConnectionSettings.Server_Type_Enum.PostgreSQL_Type
                     Const T As String = "WITH t AS (SELECT c.*, n.nspname FROM pg_class c JOIN pg_namespace n ON n.oid = c.relnamespace WHERE n.nspname = COALESCE(@schema, current_schema()) AND c.relname = @name AND c.relkind IN ('r','p','v','m')) "
                     queries = {
-                        T & "SELECT nspname || '.' || relname AS table_name, GREATEST(reltuples, 0)::bigint AS ""numberofRows"", pg_total_relation_size(oid) / 1024.0 AS ""Total_size_in_k""," &
+                        T & "SELECT nspname || '.' || relname AS table_name, (xpath('/row/c/text()', query_to_xml(format('SELECT count(*) AS c FROM %I.%I', nspname, relname), false, true, '')))[1]::text::bigint AS ""numberofRows"", pg_total_relation_size(oid) / 1024.0 AS ""Total_size_in_k""," &
                         " pg_table_size(oid) / 1024.0 AS ""Data_size_in_k"", pg_indexes_size(oid) / 1024.0 AS ""Index_size_in_k"", CASE WHEN relkind = 'p' OR relispartition THEN 1 ELSE 0 END AS is_partitioned, 0 AS is_compressed," &
                         " COALESCE((SELECT spcname FROM pg_tablespace s WHERE s.oid = t.reltablespace), 'pg_default') AS ""MainFileGroup"", NULL AS create_date, NULL AS modify_date, NULL AS last_user_update, now() AS time_stamp FROM t",
                         T & "SELECT a.attname AS ""ColumnName"", y.typname AS ""DataType"", GREATEST(a.atttypmod - 4, 0) AS ""DataSize"", CASE WHEN a.attnotnull THEN 0 ELSE 1 END AS is_nullable," &
