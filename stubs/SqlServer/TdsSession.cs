@@ -77,7 +77,6 @@ namespace SqlServerStandIn
                         {
                             w = new TdsWriter();
                             w.Error(50000, 16, Reason(e));
-                            w.DoneToken(TdsWriter.Done, TdsWriter.DoneError, 0, 0);
                         }
                         Send(w.ToArray());
                     }
@@ -195,7 +194,6 @@ namespace SqlServerStandIn
             catch (Exception e)
             {
                 w.Error(18456, 14, "Login failed for user '" + user + "'. " + Reason(e));
-                w.DoneToken(TdsWriter.Done, TdsWriter.DoneError, 0, 0);
                 Send(w.ToArray());
                 return false;
             }
@@ -290,8 +288,7 @@ namespace SqlServerStandIn
             }
             catch (Exception e)
             {
-                w.Error(50000, 16, Reason(e));
-                w.DoneToken(rpc ? TdsWriter.DoneProc : TdsWriter.Done, TdsWriter.DoneError, 0, 0);
+                w.Error(50000, 16, Reason(e), rpc ? TdsWriter.DoneProc : TdsWriter.Done);
                 return;
             }
             if (rpc)
@@ -319,8 +316,7 @@ namespace SqlServerStandIn
             }
             if (!procedure.Equals("sp_executesql", StringComparison.OrdinalIgnoreCase) || values.Count == 0)
             {
-                w.Error(2812, 16, "Could not find stored procedure '" + procedure + "'.");
-                w.DoneToken(TdsWriter.DoneProc, TdsWriter.DoneError, 0, 0);
+                w.Error(2812, 16, "Could not find stored procedure '" + procedure + "'.", TdsWriter.DoneProc);
                 return;
             }
             // A bit or a NULL goes as an untyped literal, so that PostgreSQL reads it as the type its place needs (1 = 1, a boolean column).
@@ -365,7 +361,6 @@ namespace SqlServerStandIn
             catch (PostgresException e)
             {
                 w.Error(50000, 16, Reason(e));
-                w.DoneToken(TdsWriter.Done, TdsWriter.DoneError, 0, 0);
             }
         }
 

@@ -97,7 +97,8 @@ namespace SqlServerStandIn
             w.Write(new byte[] { 16, 0, 0x03, 0xE8 });
         }
 
-        public void Error(int number, byte severity, string message)
+        /// <summary>An error, and the done token (DONE, or DONEPROC for a call) that ends the request with it.</summary>
+        public void Error(int number, byte severity, string message, byte done = Done)
         {
             if (message.Length > 4000) message = message.Substring(0, 4000);
             const string server = "SqlServerStandIn";
@@ -110,6 +111,7 @@ namespace SqlServerStandIn
             BVarChar(server);
             BVarChar("");
             w.Write(1);
+            DoneToken(done, DoneError, 0, 0);
         }
 
         public void DoneToken(byte token, ushort status, ushort command, long count)
@@ -212,11 +214,6 @@ namespace SqlServerStandIn
                     if (data.Length > 0) { w.Write(data.Length); w.Write(data); }
                     w.Write(0);
                     return;
-                case ColumnKind.Date:
-                    if (isNull) { w.Write((byte)0); return; }
-                    w.Write((byte)3);
-                    Date((DateTime)v);
-                    return;
             }
             if (isNull) { w.Write((byte)0); return; }
             switch (c.Kind)
@@ -240,6 +237,7 @@ namespace SqlServerStandIn
                     w.Write(new byte[16 - Math.Min(digits.Length, 16)]);
                     break;
                 case ColumnKind.Guid: w.Write((byte)16); w.Write(((Guid)v).ToByteArray()); break;
+                case ColumnKind.Date: w.Write((byte)3); Date((DateTime)v); break;
                 case ColumnKind.Time: w.Write((byte)5); Time(((TimeSpan)v).Ticks); break;
                 case ColumnKind.DateTime2:
                     var t = (DateTime)v;
