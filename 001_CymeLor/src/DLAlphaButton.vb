@@ -38,7 +38,7 @@ Public Class DLAlphaButton
 
     Private DoneAlphaAnimation As Boolean = True
     Private DoneColorAnimation As Boolean = True
-    Private DoneTextColorAnimation As Boolean = False
+    Private DoneTextColorAnimation As Boolean = True
     Private DoneImageAnimation As Boolean = True
 
     Private _ButtonForeColor As Color = Color.Black
@@ -723,9 +723,8 @@ Public Class DLAlphaButton
                 End If
             End If
             ' The animation timer stops only when all four flags are True. _InitAnimationBits
-            ' never clears the flags of disabled effects, so they keep their last value.
-            ' DoneTextColorAnimation starts False and only turns True when the shared percent
-            ' reaches an end.
+            ' never clears the flags of disabled effects, so they keep their last value; all four
+            ' start True, so a disabled effect never holds the timer.
             If DoneAlphaAnimation = True And DoneColorAnimation = True And DoneTextColorAnimation = True And DoneImageAnimation = True Then
                 AnimationStyle = AnimationStyleEnum.None
                 TimerAnimation.Enabled = False

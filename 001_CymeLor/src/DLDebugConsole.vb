@@ -130,13 +130,14 @@ Public Class DLDebugConsole
                         Me.loggerObject = New DLLogger
                     End If
 
-                    RichTextBox1.SelectionColor = Me.loggerObject.GetColorBySeverity(LogSeverity, IsDarkBackground)
-
                     If IncludeDate = True Then LogMessage = "[" & Now.ToString & "] " & LogMessage
 
+                    ' The colour is set once the caret is at the end, so it applies to the new line
+                    ' and not to text the user has selected.
                     If Me.ScrollEnabled = True Then
                         ' With the caret at the end, the append scrolls the view to the new line.
                         RichTextBox1.SelectionStart = RichTextBox1.TextLength
+                        RichTextBox1.SelectionColor = Me.loggerObject.GetColorBySeverity(LogSeverity, IsDarkBackground)
                         RichTextBox1.AppendText(LogMessage & vbNewLine)
                     Else
                         RichTextBox1.SuspendLayout()
@@ -144,6 +145,7 @@ Public Class DLDebugConsole
                         ' left it.
                         Dim savStart As Integer = RichTextBox1.SelectionStart
                         RichTextBox1.SelectionStart = RichTextBox1.TextLength
+                        RichTextBox1.SelectionColor = Me.loggerObject.GetColorBySeverity(LogSeverity, IsDarkBackground)
                         RichTextBox1.AppendText(LogMessage & vbNewLine)
                         RichTextBox1.SelectionStart = savStart
                         RichTextBox1.ResumeLayout()
@@ -174,7 +176,9 @@ Public Class DLDebugConsole
     End Sub
 
     Private Sub ViewLogFileToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ViewLogFileToolStripMenuItem.Click
-        ' The path is quoted so spaces in it survive.
+        ' The path is quoted so spaces in it survive. Without a logger yet, the default logger's
+        ' file is shown, as a first message would create it.
+        If Me.loggerObject Is Nothing Then Me.loggerObject = New DLLogger
         Shell("notepad """ & Me.loggerObject.logFilename & """", AppWinStyle.NormalFocus)
     End Sub
 

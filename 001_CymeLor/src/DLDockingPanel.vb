@@ -147,6 +147,8 @@ Public Class DLDockingPanel
         End Get
         Set(ByVal value As String)
             _Title = value
+            ' Also the text that expanding a collapsed panel restores.
+            _Text = value
             DlWindowTitle1.Title = value
         End Set
     End Property

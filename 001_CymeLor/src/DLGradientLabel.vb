@@ -22,6 +22,7 @@ Public Class DLGradientLabel
         End Get
         Set(value As String)
             GradientAnimation1.Caption = value
+            RaiseEvent TextChanged(Me, EventArgs.Empty)
         End Set
     End Property
 

@@ -239,7 +239,9 @@ Public Class DLIntellisenseBox
         End If
     End Sub
     Private Sub __textBoxHost_LostFocus(sender As Object, e As EventArgs) Handles __textBoxHost.LostFocus
-        Me.Hide()
+        ' A click on the list takes the focus from the host; the list stays, so that the click can
+        ' report its row.
+        If Not Me.ContainsFocus Then Me.Hide()
     End Sub
 
     Private Sub __textBoxHost_TextChanged(sender As Object, e As EventArgs) Handles __textBoxHost.TextChanged

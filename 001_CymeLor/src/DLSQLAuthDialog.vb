@@ -768,13 +768,14 @@ Partial Public Class DLSQLAuthDialog
                         If (.Item("Version").ToString <> "") Then
                             ' The group key is the first two characters of the version with any
                             ' dot removed. "10.50.1600" gives "10" and "9.00.1399" gives "9". The
-                            ' Case values below are compared against this string.
+                            ' Case values below are compared against its number, which is 0 for an
+                            ' empty key or one that starts with a letter.
                             sVersion = Replace(Strings.Left(.Item("Version"), 2), ".", "")
                         Else
                             sVersion = ""
                         End If
 
-                        Select Case sVersion
+                        Select Case Val(sVersion)
                             Case 8
                                 oldItem.Group = lvServers.Groups("grp_2000")
                             Case 9
@@ -802,8 +803,8 @@ Partial Public Class DLSQLAuthDialog
                                     Dim newGroup As New ListViewGroup
                                     newGroup.Name = "grp_Others_" & sVersion
                                     newGroup.Header = "Other Version: " & sVersion
-                                    If (Not lvServers.Groups.Contains(newGroup)) Then lvServers.Groups.Add(newGroup)
-                                    oldItem.Group = newGroup
+                                    If lvServers.Groups(newGroup.Name) Is Nothing Then lvServers.Groups.Add(newGroup)
+                                    oldItem.Group = lvServers.Groups(newGroup.Name)
                                     newGroup = Nothing
                                 Else
                                     oldItem.Group = lvServers.Groups("grp_Others")
@@ -874,8 +875,9 @@ Partial Public Class DLSQLAuthDialog
     Friend Function StripReadableString(ByVal stIn As String, Optional ByVal StartPoint As Integer = 1) As String
         Dim stOut As String = stIn
 
+        ' A text shorter than the skipped part leaves nothing.
         If (StartPoint > 1) Then
-            stOut = stOut.Remove(0, StartPoint - 1)
+            stOut = stOut.Remove(0, Math.Min(StartPoint - 1, stOut.Length))
         End If
 
         Try
@@ -904,9 +906,14 @@ Partial Public Class DLSQLAuthDialog
         Try
             While (i < Machines.Length)
                 ' Marking the entry in progress before the probe starts is what keeps a thread
-                ' that reaches it later from probing the same machine again.
-                If (Machines(i).Status = MasterBrowseList.SCANSTATUS.DetectionPending) Then           'If the machine is still pending, try to connect on the specified port
-                    Machines(i).Status = MasterBrowseList.SCANSTATUS.DetectionInProgress
+                ' that reaches it later from probing the same machine again; the check and the
+                ' mark are made under one lock, so only one thread takes each machine.
+                Dim claimed As Boolean
+                SyncLock Machines
+                    claimed = (Machines(i).Status = MasterBrowseList.SCANSTATUS.DetectionPending)
+                    If claimed Then Machines(i).Status = MasterBrowseList.SCANSTATUS.DetectionInProgress
+                End SyncLock
+                If claimed Then           'If the machine is still pending, try to connect on the specified port
                     With Machines(i)
                         If (bc.CheckServerPort(.Name, .TestedPort, response)) And (response <> "") Then             'if server is found and sane response, mark as positive
                             Machines(i).Status = MasterBrowseList.SCANSTATUS.DetectionSuccess
@@ -1186,7 +1193,7 @@ Partial Public Class DLSQLAuthDialog
 
         Dim defaultLogins() As String = New String() {"sa", "root", "sysdba", "SYSDBA"}                         'main default logins
         'check if current value is empty OR one of the known defaults
-        If currentValue = "" Or defaultLogins.Any(Function(n As String) currentValue.Contains(n)) Then
+        If currentValue = "" Or defaultLogins.Contains(currentValue) Then
             With prp_ConnectionSettings
                 If .Server_Type = SQLLibConnectionSettings.Server_Type_Enum.SQL_Server_Type Then
                     currentValue = "sa"
@@ -1560,10 +1567,6 @@ Partial Public Class DLSQLAuthDialog
             MyLogger = New DLLogger
         End If
 
-        ' The scan starts before the settings object is created further down, if the host has not
-        ' assigned one yet.
-        Thread_ServerList.RunWorkerAsync()
-
         cboAuthentication.Text = "Windows Authentication"
         SetAuthSelection()
         SetProtocolSelection()
@@ -1594,6 +1597,9 @@ Partial Public Class DLSQLAuthDialog
             prp_ConnectionSettings.Database = getDefaultDatabase(prp_ConnectionSettings.Database)
             prp_ConnectionSettings.Username = GetDefaultLogin(prp_ConnectionSettings.Username)
         End If
+
+        ' The scan starts once there are settings, the host's or the default ones made above.
+        Thread_ServerList.RunWorkerAsync()
 
         lblTestConnectionStatus.Visible = False
         ' This runs last, so the host's settings override the authentication default set above.

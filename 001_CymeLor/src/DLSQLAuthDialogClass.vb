@@ -145,8 +145,9 @@ Public Class DLSQLAuthDialogClass
 
 		StripReadableString = stIn
 
+		' A text shorter than the skipped part leaves nothing.
 		If StartPoint > 1 Then
-			StripReadableString = StripReadableString.Remove(0, StartPoint - 1)
+			StripReadableString = StripReadableString.Remove(0, Math.Min(StartPoint - 1, StripReadableString.Length))
 		End If
 
 		Try
@@ -175,8 +176,13 @@ Public Class DLSQLAuthDialogClass
 
 		Try
 			While x < Machines.Length
-				If Machines(x).Status = 0 Then
-					Machines(x).Status = -1
+				' The check and the claim are made under one lock, so only one thread takes each machine.
+				Dim claimed As Boolean
+				SyncLock Machines
+					claimed = (Machines(x).Status = 0)
+					If claimed Then Machines(x).Status = -1
+				End SyncLock
+				If claimed Then
 					With Machines(x)
 						If myBrowser.CheckServerPort(
 					  .Name, .TestedPort, strResponse) Then

@@ -132,11 +132,14 @@ Public Class DLSQLEditor
                 FileIO.FileSystem.CreateDirectory(sFileandPath)
             End If
 
-            If FileIO.FileSystem.FileExists(sFileandPath & "SyntaxModes.xml") = False Then
+            ' Both files are fetched again while either is missing, so a download that failed is
+            ' retried on the next start.
+            If FileIO.FileSystem.FileExists(sFileandPath & "SyntaxModes.xml") = False Or FileIO.FileSystem.FileExists(sFileandPath & "OSQL.xshd") = False Then
 
-                Dim cWebDwl As WebClient = New WebClient
-                cWebDwl.DownloadFile("http://www.vendor.example/stuff/SyntaxModes.xml", My.Application.Info.DirectoryPath & "\AppAddOns\SyntaxModes.xml")
-                cWebDwl.DownloadFile("http://www.vendor.example/stuff/OSQL.txt", My.Application.Info.DirectoryPath & "\AppAddOns\OSQL.xshd")
+                Using cWebDwl As WebClient = New WebClient
+                    cWebDwl.DownloadFile("http://www.vendor.example/stuff/SyntaxModes.xml", My.Application.Info.DirectoryPath & "\AppAddOns\SyntaxModes.xml")
+                    cWebDwl.DownloadFile("http://www.vendor.example/stuff/OSQL.txt", My.Application.Info.DirectoryPath & "\AppAddOns\OSQL.xshd")
+                End Using
             End If
 
         Catch ex As Exception

@@ -7,9 +7,9 @@ Public Class DLSmartTextbox
     Protected Overrides ReadOnly Property CreateParams As CreateParams
         Get
 
-            ' Avoids flicker while resizing.
+            ' Avoids flicker while resizing: WS_EX_COMPOSITED is added to the base styles.
             Dim param As CreateParams = MyBase.CreateParams
-            param.ExStyle = &H20
+            param.ExStyle = param.ExStyle Or &H2000000
             Return param
         End Get
     End Property

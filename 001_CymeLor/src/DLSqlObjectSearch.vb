@@ -63,18 +63,25 @@ Public Class DLSqlObjectSearch
 
             If Not mtp Is Nothing Then
                 Dim args As New StructObjectSearchParameters
-                args.SearchString = Me.txtSearch.Text
+                Dim searchAsync As Boolean
+                ' The search box and options are read on the UI thread, also when GoSearch runs
+                ' inside DoWork.
+                Dim readOptions As Action = Sub()
+                                                args.SearchString = Me.txtSearch.Text
 
-                If Me.chkWildCard.Checked = True Then
-                    args.SearchWildCardSwitch = EnumSearchWildCardSwitch.Wildcards
-                Else
-                    args.SearchWildCardSwitch = EnumSearchWildCardSwitch.Exact
-                End If
+                                                If Me.chkWildCard.Checked = True Then
+                                                    args.SearchWildCardSwitch = EnumSearchWildCardSwitch.Wildcards
+                                                Else
+                                                    args.SearchWildCardSwitch = EnumSearchWildCardSwitch.Exact
+                                                End If
 
-                ' With All Databases checked, no name is added to ListOfDatabases.
-                If Me.RadioButtonDatabasesSpecific.Checked = True Then
-                    args.ListOfDatabases.Add(txtSpecificDatabase.Text)
-                End If
+                                                ' With All Databases checked, no name is added to ListOfDatabases.
+                                                If Me.RadioButtonDatabasesSpecific.Checked = True Then
+                                                    args.ListOfDatabases.Add(txtSpecificDatabase.Text)
+                                                End If
+                                                searchAsync = Me.chkAsync.Checked
+                                            End Sub
+                If Me.InvokeRequired Then Me.Invoke(readOptions) Else readOptions()
 
                 Dim dtReturn As DataTable
 
@@ -84,7 +91,7 @@ Public Class DLSqlObjectSearch
 
                 ' Blocks the worker thread until the multiplier returns. Cancel reaches it only
                 ' through CancelAllThreads.
-                dtReturn = mtp.ObjectSearch(args, Me.chkAsync.Checked, False)
+                dtReturn = mtp.ObjectSearch(args, searchAsync, False)
                 _bw_Dt_Return = dtReturn
 
             Else
@@ -107,9 +114,12 @@ Public Class DLSqlObjectSearch
     End Sub
 
     Private Sub goObjectSearch()
-        ' Empty search text never starts a search.
-        If Me.txtSearch.Text <> "" And Me._IsRunning = False Then
+        ' Empty search text never starts a search, nor does a search whose worker is still busy.
+        ' The table of the last search is dropped, so a search that fails or cannot run raises
+        ' no results.
+        If Me.txtSearch.Text <> "" And Me._IsRunning = False And Not Me.BackgroundWorker1.IsBusy Then
             IsSearchCancel = False
+            _bw_Dt_Return = Nothing
 
             Dim ValueList As List(Of String) = New List(Of String)
             ValueList.Add(txtSearch.Text)
@@ -134,8 +144,9 @@ Public Class DLSqlObjectSearch
 
     Private Sub BackgroundWorker1_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
         ' Runs on the UI thread. The flag is cleared before SearchResults is raised, so a handler
-        ' may start another search.
+        ' may start another search. A search that threw is logged.
         Me._IsRunning = False
+        If e.Error IsNot Nothing Then WriteToLog("Object search failed: " & e.Error.Message, DLLogger.LogSeverity_Enum.ERROR_, "DLSqlObjectSearch")
         ' A Nothing table raises no event, but the progress panel is still hidden.
         If Not Me._bw_Dt_Return Is Nothing Then
             RaiseEvent SearchResults(_bw_Dt_Return)

@@ -308,8 +308,10 @@ Public Class DLTableViewer
 
 
     Private Sub ReportError(ByVal Ex As Exception, Optional ByVal sName As String = "", Optional ByVal overrideDefaultSeverity As GalteZa.DLLogger.LogSeverity_Enum = GalteZa.DLLogger.LogSeverity_Enum.Error, Optional ByVal includeMsgBox As Boolean = False, Optional ByVal extraInfo As String = Nothing)
-        ' Errors go only to WR. When WR is Nothing they are not reported anywhere.
-        If WR IsNot Nothing Then WR.ReportError(Ex, "DLEffects", GalteZa.DLLogger.LogSeverity_Enum.Error, False, Nothing, False)
+        ' Errors go only to WR, under sName (or the control's name) and the given severity. When WR
+        ' is Nothing they are not reported anywhere. No message box is shown here: a failed query
+        ' that asks for one has shown it already, from SqlLib.OpenDataTable.
+        If WR IsNot Nothing Then WR.ReportError(Ex, If(sName = "", "DLTableViewer", sName), overrideDefaultSeverity, False, Nothing, False)
     End Sub
 
     ''' <summary>

@@ -130,7 +130,8 @@ Public Class DLWindowResizer
             End If
 
             If _theParent IsNot Nothing Then
-                If _theParent.BackColor <> _theParent.TransparencyKey Then
+                ' Only a form has a TransparencyKey.
+                If TypeOf _theParent Is Form AndAlso _theParent.BackColor <> _theParent.TransparencyKey Then
 
                 End If
                 _SetAnchor()

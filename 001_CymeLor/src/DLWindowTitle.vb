@@ -600,6 +600,11 @@ Public Class DLWindowTitle
             _SetAnchor()
             _UpdateTitleFromParent()
             _SetBWIcon(_IconAutoBlackAndWhite)
+            ' The designer or caller sets ExportIconToParentForm after the constructor, so the
+            ' icon is handed to the form here, once it has a parent form.
+            If _ExportIconToParentForm Then
+                Me.ParentForm.Icon = _Icon
+            End If
             ApplySettings()
 
         Catch ex As Exception
@@ -818,7 +823,7 @@ Public Class DLWindowTitle
             _SetDockIcon()
         End If
     End Sub
-    Private Sub btnMaxRestore_Click_1(ByVal sender As Object, ByVal e As EventArgs) Handles btnMaxRestore.Click, btnMaxRestore.ButtonClick, GradientAnimation1.DoubleClick, GradientAnimation1.MouseDoubleClick
+    Private Sub btnMaxRestore_Click_1(ByVal sender As Object, ByVal e As EventArgs) Handles btnMaxRestore.Click, btnMaxRestore.ButtonClick, GradientAnimation1.MouseDoubleClick
         _HandleMaxClickOrDoubleClick()
     End Sub
     ''' <summary>
@@ -1246,9 +1251,6 @@ Public Class DLWindowTitle
         Me.InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        If _ExportIconToParentForm Then
-            Me.ParentForm.Icon = _Icon
-        End If
     End Sub
 
     ''' <summary>
@@ -1319,8 +1321,12 @@ Public Class DLWindowTitle
                 AnimationTimer.Enabled = False
         End Select
         ' Rebuilt from _Icon on every tick, including the tick that stops the timer, so the last
-        ' frame shows the exact end blend.
-        GradientAnimation1.Image = fx.BlendImageFast(_Icon.ToBitmap(), _IconMouseOver.ToBitmap(), AnimationBlendPR, Me.ParentForm.TransparencyKey)
+        ' frame shows the exact end blend; back at the start, the black-and-white icon returns
+        ' where IconAutoBlackAndWhite asks for it.
+        Using regular As Bitmap = _Icon.ToBitmap(), highlight As Bitmap = _IconMouseOver.ToBitmap()
+            GradientAnimation1.Image = fx.BlendImageFast(regular, highlight, AnimationBlendPR, Me.ParentForm.TransparencyKey)
+        End Using
+        If AnimationBlendPR <= 0 And _IconAutoBlackAndWhite Then _SetBWIcon(True)
     End Sub
     Private Sub _SetBWIcon(ByVal bValue As Boolean)
         Try

@@ -172,6 +172,37 @@ Public Class CatalogTests
     End Sub
 
     <Fact>
+    Public Sub DLSqlObjectSearch_EnterSearchesAndASearchThatCannotRunRaisesNoOldResults()
+        Dim logger As New DLLogger("CymeLorTests_search")
+        Dim mtp As New SQLLibMultiplier(SqlLibConnectionTests.TestLib(ST.MySQL_Server))
+        Using form As New Form, search As New DLSqlObjectSearch With {.RepositorySqlMultiplierObject = mtp, .LoggerWrapper = New Common.DLProjectWrapper(logger)}
+            form.Controls.Add(search)
+            form.Show()
+            Dim found As New List(Of Integer)
+            AddHandler search.SearchResults, Sub(t) found.Add(t.Rows.Count)
+            Dim box As Control = search.Controls.Find("txtSearch", True)(0)
+            Dim worker As ComponentModel.BackgroundWorker = GetType(DLSqlObjectSearch).GetProperty("BackgroundWorker1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(search)
+            Dim pressEnter = Sub()
+                                 box.Text = "t6_orders"
+                                 Invoke(box, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+                                 While worker.IsBusy
+                                     Application.DoEvents()
+                                 End While
+                             End Sub
+            pressEnter()
+            Assert.Equal({1}, found)
+            search.RepositorySqlMultiplierObject = Nothing
+            pressEnter()
+            search.RepositorySqlMultiplierObject = mtp
+            AddHandler search.SearchStarting, Sub(p) Throw New InvalidOperationException("host handler failed")
+            pressEnter()
+            Assert.Equal({1}, found)
+        End Using
+        Assert.Contains("host handler failed", IO.File.ReadAllText(logger.logFilename))
+        IO.File.Delete(logger.logFilename)
+    End Sub
+
+    <Fact>
     Public Sub DLSqlObjectSearch_SpecificDatabaseIsTypedWhileItsOptionIsChecked()
         Dim mtp As New SQLLibMultiplier(SqlLibConnectionTests.TestLib(ST.MySQL_Server))
         Dim outcomes As New Collections.Concurrent.ConcurrentBag(Of String)

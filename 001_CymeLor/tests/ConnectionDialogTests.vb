@@ -118,9 +118,12 @@ Public Class DLSQLAuthDialogTests
                            Assert.Equal("postgres", dialog.cboDatabase.Text)
                            Assert.Equal(SqlLib.Connection_Status_Enum.Status_Success, dialog.ConnectionValidate())
                            dialog.cboDatabase.Text = "cymelor_test"
+                           ' A login that only contains a default login's name is the user's own too.
+                           dialog.Controls.Find("txtUsername", True)(0).Text = "sarah"
                            dialog.ConnectionSettings.Server_Type = SQLLibConnectionSettings.Server_Type_Enum.MySQL_Server
                            dialog.ApplySettingsToUI()
                            Assert.Equal("cymelor_test", dialog.cboDatabase.Text)
+                           Assert.Equal("sarah", dialog.ConnectionSettings.Username)
                        End Sub)
     End Sub
 

@@ -59,6 +59,14 @@ Public Class DLTreeViewExtenderTests
         Assert.Equal(tree.BackColor, order1001.BackColor)
         Assert.Equal("tag Order 1001", order1001.Tag)
         Assert.Equal(tree.HighlightColor, tree.Nodes(0).Nodes(1).BackColor)
+
+        ' A tag that is not text is highlighted without a marker and kept as it is.
+        tree.WR = New GalteZa.Common.DLProjectWrapper
+        Dim customers As TreeNode = tree.Nodes(0)
+        customers.Tag = 42
+        Assert.Equal({"Customers"}, Texts(tree.FindAll("customers", True, False, True, False, Nothing, True, True, True, True, False)))
+        Assert.Equal(tree.HighlightColor, customers.BackColor)
+        Assert.Equal(42, customers.Tag)
     End Sub
 
     <Fact>
@@ -116,6 +124,12 @@ Public Class DLTreeViewExtenderTests
         Dim holdTimer As Timer = CType(field("__swTimer").GetValue(tree), Timer) ' a WithEvents field keeps its value under a second underscore
         Assert.True(holdTimer.Enabled)
         raise("OnMouseLeave", EventArgs.Empty)
+        Assert.False(holdTimer.Enabled)
+        ' A hold ends in one drag: its tick stops the timer, also when the pressed node has gone.
+        tree.WR = New GalteZa.Common.DLProjectWrapper
+        raise("OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0))
+        tree.SelectedNode = Nothing
+        Invoke(tree, "_swTimer_Tick", holdTimer, EventArgs.Empty)
         Assert.False(holdTimer.Enabled)
 
         raise("OnNodeMouseHover", New TreeNodeMouseHoverEventArgs(tree.Nodes(0)))
@@ -190,6 +204,8 @@ Public Class DLDataGridViewExtenderTests
         Assert.EndsWith("i60" & vbTab & "60", lines(1))
         grid.CopySelectionToClipboard(False)
         Assert.Equal("i60" & vbTab & "60", Clipboard.GetText.Trim)
+        grid.ClearSelection()
+        Assert.False(grid.CopySelectionToClipboard(True))
     End Sub
 
     <Fact>
@@ -237,6 +253,14 @@ Public Class DLDebugConsoleTests
         Assert.Equal(logger.GetColorBySeverity(DLLogger.LogSeverity_Enum.WARNING, False).ToArgb, rtb.SelectionColor.ToArgb)
         rtb.Select(rtb.Text.IndexOf("err"), 3)
         Assert.Equal(logger.GetColorBySeverity(DLLogger.LogSeverity_Enum.ERROR, False).ToArgb, rtb.SelectionColor.ToArgb)
+        ' A message that arrives while the user has text selected, with scrolling off, colours only itself.
+        console.ScrollEnabled = False
+        rtb.Select(rtb.Text.IndexOf("inf"), 3)
+        logger.WriteToLog("late", DLLogger.LogSeverity_Enum.ERROR)
+        rtb.Select(rtb.Text.IndexOf("inf"), 3)
+        Assert.Equal(logger.GetColorBySeverity(DLLogger.LogSeverity_Enum.Info, False).ToArgb, rtb.SelectionColor.ToArgb)
+        rtb.Select(rtb.Text.IndexOf("late"), 4)
+        Assert.Equal(logger.GetColorBySeverity(DLLogger.LogSeverity_Enum.ERROR, False).ToArgb, rtb.SelectionColor.ToArgb)
         IO.File.Delete(logger.logFilename)
     End Sub
 
@@ -268,6 +292,25 @@ Public Class DLDebugConsoleTests
         Assert.Equal(12, console.SeverityOutput)
     End Sub
 
+    <Fact>
+    Public Sub ViewLogFileShowsTheLogInNotepadAlsoBeforeAnyMessage()
+        ' A notepad on the PATH that writes down the file it was asked to show.
+        Dim bin As String = IO.Path.Combine(IO.Path.GetTempPath, "cymelor_tests_notepad")
+        Dim shown As String = IO.Path.Combine(bin, "shown.txt")
+        IO.Directory.CreateDirectory(bin)
+        IO.File.Delete(shown)
+        IO.File.WriteAllText(IO.Path.Combine(bin, "notepad"), "#!/bin/sh" & vbLf & "echo ""$1"" > " & shown & vbLf)
+        Diagnostics.Process.Start("chmod", "+x " & IO.Path.Combine(bin, "notepad")).WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", bin & IO.Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
+        Dim console = Show(New DLDebugConsole)
+        Box(console).ContextMenuStrip.Items.Cast(Of ToolStripItem).Single(Function(i) i.Text = "View Log file").PerformClick()
+        For i = 1 To 250
+            If IO.File.Exists(shown) AndAlso IO.File.ReadAllText(shown) <> "" Then Exit For
+            Threading.Thread.Sleep(20)
+        Next
+        Assert.Equal(New DLLogger().logFilename, IO.File.ReadAllText(shown).Trim)
+    End Sub
+
 End Class
 
 Public Class DLIntellisenseBoxTests
@@ -297,6 +340,10 @@ Public Class DLIntellisenseBoxTests
         Assert.Equal("Orders", host.Text)
         Assert.False(box.Visible)
         host.Text = "prod"
+        ' A click on the list takes the focus from the host, and the list stays to report the row.
+        host.Focus()
+        list.Focus()
+        Assert.True(box.Visible)
         list.Items(0).Selected = True
         list.GetType.GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(list, {EventArgs.Empty})
         Assert.Equal("products", chosen)

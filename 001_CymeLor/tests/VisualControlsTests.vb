@@ -74,6 +74,12 @@ Public Class VisualControlsTests
             Raise(inner, "OnMouseClick", Left)
             Assert.Equal(1, clicks)
         End Using
+        ' With the colour fade off, the fade still ends: its timer stops.
+        Dim plain As New DLAlphaButton With {.Caption = "Plain", .IsColorAnimationEnabled = False}
+        Using Host(plain)
+            Raise(Part(Of Control)(plain, "btnButton"), "OnMouseEnter", EventArgs.Empty)
+            Assert.True(PumpUntil(Function() Not Part(Of Timer)(plain, "TimerAnimation").Enabled))
+        End Using
     End Sub
 
     <Fact>
@@ -90,6 +96,11 @@ Public Class VisualControlsTests
         Assert.Equal(FormWindowState.Maximized, f.WindowState)
         Click(Part(Of DLAlphaButton)(t, "btnMaxRestore"))
         Assert.Equal(FormWindowState.Normal, f.WindowState)
+        ' A double-click raises DoubleClick and MouseDoubleClick, and maximises once.
+        Raise(caption, "OnDoubleClick", EventArgs.Empty)
+        Raise(caption, "OnMouseDoubleClick", Mouse(40, 10))
+        Assert.Equal(FormWindowState.Maximized, f.WindowState)
+        Click(Part(Of DLAlphaButton)(t, "btnMaxRestore"))
 
         Dim shade As DLAlphaButton = Part(Of DLAlphaButton)(t, "btnShade")
         Click(shade)
@@ -135,8 +146,9 @@ Public Class VisualControlsTests
     Public Sub WindowTitle_CaptionImageClickOpensTheWindowMenu()
         Dim menu As New ContextMenuStrip
         menu.Items.Add("Item")
-        Dim t As New DLWindowTitle With {.Width = 400, .Icon = SystemIcons.Application, .WindowMenu = menu}
-        Using Host(t)
+        Dim t As New DLWindowTitle With {.Width = 400, .Icon = SystemIcons.Application, .WindowMenu = menu, .ExportIconToParentForm = True}
+        Using f As Form = Host(t)
+            Assert.Same(t.Icon, f.Icon)
             Dim caption As Control = Part(Of Control)(t, "GradientAnimation1")
             Raise(caption, "OnMouseClick", Mouse(200, 12))
             Assert.False(menu.Visible)
@@ -163,6 +175,17 @@ Public Class VisualControlsTests
             Assert.True(completed)
             Raise(grip, "OnMouseMove", Mouse(40, 40))
             Assert.Equal(New Size(507, 304), f.Size)
+        End Using
+        ' In a panel it resizes the panel and keeps to its corner.
+        Dim panel As New Panel With {.Size = New Size(200, 100)}
+        Dim inPanel As New DLWindowResizer With {.ResizeParentControl = True, .Location = New Point(170, 70)}
+        panel.Controls.Add(inPanel)
+        Using Host(panel)
+            Dim grip As Control = Part(Of Control)(inPanel, "pbResize")
+            Raise(grip, "OnMouseDown", Mouse(5, 5))
+            Raise(grip, "OnMouseMove", Mouse(15, 5))
+            Assert.Equal(New Size(210, 100), panel.Size)
+            Assert.Equal(180, inPanel.Left)
         End Using
     End Sub
 
@@ -194,6 +217,9 @@ Public Class VisualControlsTests
             Assert.True(seen.Count > 10)
             Raise(box, "OnLostFocus", EventArgs.Empty)
             Assert.True(PumpUntil(Function() box.BackColor.ToArgb = Color.White.ToArgb))
+            ' Its window keeps the base styles of a control that holds others.
+            Dim style As CreateParams = GetType(Control).GetProperty("CreateParams", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(s)
+            Assert.Equal(&H10000, style.ExStyle And &H10000)
         End Using
     End Sub
 

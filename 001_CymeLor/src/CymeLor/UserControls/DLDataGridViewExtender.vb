@@ -54,12 +54,12 @@ Namespace CymeLor.UserControls
         End Property
 
         ''' <summary>
-        ''' Nothing is logged while WR is Nothing. Only Ex is passed on, always under the fixed name
-        ''' and severity given below.
+        ''' Nothing is logged while WR is Nothing. The error is logged under sName, or the control's
+        ''' name when none is given, with the given severity, and shown in a message box on request.
         ''' </summary>
         Private Sub ReportError(Ex As Exception, Optional sName As String = "", Optional overrideDefaultSeverity As LogSeverity_Enum = LogSeverity_Enum.ERROR_, Optional includeMsgBox As Boolean = False, Optional extraInfo As String = Nothing)
             If Not WR Is Nothing Then
-                WR.ReportError(Ex, "DLEffects", LogSeverity_Enum.ERROR_, False, Nothing, False)
+                WR.ReportError(Ex, If(sName = "", "DLDataGridViewExtender", sName), overrideDefaultSeverity, includeMsgBox, Nothing, False)
             End If
         End Sub
 
@@ -276,6 +276,9 @@ Namespace CymeLor.UserControls
                 Dim dt = CType(DataSource, DataTable)
                 Dim newColumn As New DataColumn
                 Dim curColumn As DataColumn = WhichColumn
+                ' A column that a key, relation or expression needs cannot be removed, so the table
+                ' is left as it is.
+                If Not dt.Columns.CanRemove(curColumn) Then Throw New ArgumentException("Column " & curColumn.ColumnName & " is part of a key, relation or expression and cannot be converted")
 
                 newColumn.ColumnName = curColumn.ColumnName
 
@@ -322,8 +325,15 @@ Namespace CymeLor.UserControls
             End If
 
 
-            ' Clipboard access needs an STA thread, as the Windows Forms UI thread is.
-            Clipboard.SetDataObject(dg.GetClipboardContent())
+            ' Clipboard access needs an STA thread, as the Windows Forms UI thread is. With no cell
+            ' selected there is no content, and another process may hold the clipboard; both return
+            ' False.
+            Try
+                Clipboard.SetDataObject(dg.GetClipboardContent())
+            Catch ex As Exception
+                ReportError(ex)
+                bRes = False
+            End Try
 
             Return bRes
         End Function
@@ -334,8 +344,7 @@ Namespace CymeLor.UserControls
                 If ShowRowNumber Then
                     Dim ff As FontFamily = Font.FontFamily
                     ' Row numbers use a font one point smaller than the grid font.
-                    Dim fnt As New Font(ff, Font.Size - 1, FontStyle.Regular)
-                    Using b As New SolidBrush(RowHeadersDefaultCellStyle.ForeColor)
+                    Using fnt As New Font(ff, Font.Size - 1, FontStyle.Regular), b As New SolidBrush(RowHeadersDefaultCellStyle.ForeColor)
                         ' Numbers are 1-based, so row index 0 draws "1", offset 2 px right and 4
                         ' px down from the row's top-left corner.
                         e.Graphics.DrawString((e.RowIndex + 1).ToString(System.Globalization.CultureInfo.CurrentUICulture), fnt, b, e.RowBounds.Location.X + 2, e.RowBounds.Location.Y + 4)

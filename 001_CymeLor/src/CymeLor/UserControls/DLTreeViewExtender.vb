@@ -110,7 +110,7 @@ Public Class DLTreeViewExtender
 
     Private Sub ReportError(ByVal Ex As Exception, Optional ByVal ExtraString As String = "")
         If Not WR Is Nothing Then
-            WR.ReportError(Ex, "DLEffects", GalteZa.DLLogger.LogSeverity_Enum.Critical, False, Nothing, False)
+            WR.ReportError(Ex, If(ExtraString = "", "DLTreeViewExtender", ExtraString), GalteZa.DLLogger.LogSeverity_Enum.Critical, False, Nothing, False)
         Else
             ' Without a wrapper, every reported error shows a modal message box.
             MsgBox(Ex.Message, MsgBoxStyle.Critical)
@@ -265,6 +265,7 @@ Public Class DLTreeViewExtender
                 ' Offset takes integers, so the scaled Double width is rounded on conversion.
                 DrawPos.Offset(TextOffset, 0)
 
+                brCol.Dispose()
                 brCol = New SolidBrush(HighlightWrappedTextColor)
                 e.Graphics.DrawString(sMatchWrappedText, Me.Font, brCol, DrawPos)
             Else
@@ -273,6 +274,7 @@ Public Class DLTreeViewExtender
                 ' set it through HighlightWrappedText.
                 e.DrawDefault = True
             End If
+            brCol.Dispose()
         End If
     End Sub
 
@@ -356,15 +358,17 @@ Public Class DLTreeViewExtender
                     bounds.Size = New Size(bounds.Width - 1, bounds.Height - 1)
                     ' The outline is drawn straight on the control surface and kept nowhere, so
                     ' the next repaint of that area removes it.
-                    Me.CreateGraphics.DrawRectangle(myPenHighlight, bounds)
+                    Using g As Graphics = Me.CreateGraphics
+                        g.DrawRectangle(myPenHighlight, bounds)
+                    End Using
                 Finally
                     myPenHighlight.Dispose()
                 End Try
             End If
 
-            ' The "/hl/" marker lets unHighlightNode find nodes highlighted in tag mode. Nodes
-            ' with a Nothing tag get no marker.
-            If HighlightUseTag = True And Not theNode.Tag Is Nothing Then
+            ' The "/hl/" marker lets unHighlightNode find nodes highlighted in tag mode. Only a
+            ' text tag takes it, so a node whose tag is Nothing or another object gets no marker.
+            If HighlightUseTag = True And TypeOf theNode.Tag Is String Then
                 If theNode.Tag.Contains("/hl/") = False Then
                     theNode.Tag += "/hl/"
                 End If
@@ -706,6 +710,8 @@ Public Class DLTreeViewExtender
     End Sub
 
     Private Sub _swTimer_Tick(sender As Object, e As EventArgs) Handles _swTimer.Tick
+        ' One hold starts one drag: the drag swallows the mouse release that would stop the timer.
+        TimerTickEnd()
         Try
 
             ' The original colour is saved so DragDrop can restore it. If no node is selected, the
@@ -933,8 +939,9 @@ Public Class DLTreeViewExtender
         Dim selectedNodes As List(Of TreeNode) = Me.GetAllSelectedNodes(Me.Nodes)
         For Each XNode As TreeNode In selectedNodes
             ' Each selected node must have a Name found in newDL, or indexing the empty Find
-            ' result throws. With duplicate names, the first found wins.
-            newDL.SelectedNode = newDL.Nodes.Find(XNode.Name, True)(0)
+            ' result throws. With duplicate names, the first found wins. A node without a Name
+            ' cannot be looked up, so it is not selected in newDL.
+            If XNode.Name <> "" Then newDL.SelectedNode = newDL.Nodes.Find(XNode.Name, True)(0)
         Next
 
         Return newDL
