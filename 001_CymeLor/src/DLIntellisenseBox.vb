@@ -239,9 +239,9 @@ Public Class DLIntellisenseBox
         End If
     End Sub
     Private Sub __textBoxHost_LostFocus(sender As Object, e As EventArgs) Handles __textBoxHost.LostFocus
-        ' A click on the list takes the focus from the host; the list stays, so that the click can
-        ' report its row.
-        If Not Me.ContainsFocus Then Me.Hide()
+        ' A press on the list takes the focus from the host while the pointer is over the list; the
+        ' list stays, so that the click can report its row.
+        If Not Me.ClientRectangle.Contains(Me.PointToClient(Cursor.Position)) Then Me.Hide()
     End Sub
 
     Private Sub __textBoxHost_TextChanged(sender As Object, e As EventArgs) Handles __textBoxHost.TextChanged

@@ -340,8 +340,9 @@ Public Class DLIntellisenseBoxTests
         Assert.Equal("Orders", host.Text)
         Assert.False(box.Visible)
         host.Text = "prod"
-        ' A click on the list takes the focus from the host, and the list stays to report the row.
+        ' A press on the list takes the focus from the host, and the list stays to report the row.
         host.Focus()
+        Cursor.Position = list.PointToScreen(New Point(5, 5))
         list.Focus()
         Assert.True(box.Visible)
         list.Items(0).Selected = True
