@@ -651,7 +651,6 @@ Partial Class DLSQLAuthDialog
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents _bad_cboConnectionProtocol As System.Windows.Forms.ComboBox
     Friend WithEvents lblConnectionProtocol As System.Windows.Forms.Label
     Friend WithEvents Label7 As System.Windows.Forms.Label
     Friend WithEvents Label6 As System.Windows.Forms.Label
@@ -665,7 +664,6 @@ Partial Class DLSQLAuthDialog
     Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
     Friend WithEvents Button1 As System.Windows.Forms.Button
     Friend WithEvents gWorking As MRG.Controls.UI.LoadingCircle
-    Friend WithEvents _bad_chkEncrypt As System.Windows.Forms.CheckBox
     Friend WithEvents lblTestConnectionStatus As System.Windows.Forms.Label
     Friend WithEvents lblConnectionTimeoutCounter As System.Windows.Forms.Label
     Friend WithEvents TimerConnectionTimeout As System.Windows.Forms.Timer

@@ -374,7 +374,7 @@ Partial Public Class DLSQLAuthDialog
         Me.tAdvanced = New System.Windows.Forms.TabPage()
         Me.Label7 = New System.Windows.Forms.Label()
         Me.Label6 = New System.Windows.Forms.Label()
-        Me._bad_cboConnectionProtocol = New System.Windows.Forms.ComboBox()
+        Me.cboConnectionProtocol = New System.Windows.Forms.ComboBox()
         Me.lblConnectionProtocol = New System.Windows.Forms.Label()
         Me.tBrowser = New System.Windows.Forms.TabPage()
         Me.lvServers = New System.Windows.Forms.ListView()
@@ -531,7 +531,7 @@ Partial Public Class DLSQLAuthDialog
         Me.tAdvanced.BackColor = System.Drawing.Color.Transparent
         Me.tAdvanced.Controls.Add(Me.Label7)
         Me.tAdvanced.Controls.Add(Me.Label6)
-        Me.tAdvanced.Controls.Add(Me._bad_cboConnectionProtocol)
+        Me.tAdvanced.Controls.Add(Me.cboConnectionProtocol)
         Me.tAdvanced.Controls.Add(Me.lblConnectionProtocol)
         Me.tAdvanced.Location = New System.Drawing.Point(4, 23)
         Me.tAdvanced.Name = "tAdvanced"
@@ -560,13 +560,13 @@ Partial Public Class DLSQLAuthDialog
         Me.Label6.TabIndex = 17
         Me.Label6.Text = "Connection Timeout:"
         '
-        '_bad_cboConnectionProtocol
+        'cboConnectionProtocol
         '
-        Me._bad_cboConnectionProtocol.FormattingEnabled = True
-        Me._bad_cboConnectionProtocol.Location = New System.Drawing.Point(130, 5)
-        Me._bad_cboConnectionProtocol.Name = "cboConnectionProtocol"
-        Me._bad_cboConnectionProtocol.Size = New System.Drawing.Size(164, 22)
-        Me._bad_cboConnectionProtocol.TabIndex = 5
+        Me.cboConnectionProtocol.FormattingEnabled = True
+        Me.cboConnectionProtocol.Location = New System.Drawing.Point(130, 5)
+        Me.cboConnectionProtocol.Name = "cboConnectionProtocol"
+        Me.cboConnectionProtocol.Size = New System.Drawing.Size(164, 22)
+        Me.cboConnectionProtocol.TabIndex = 5
         '
         'lblConnectionProtocol
         '
