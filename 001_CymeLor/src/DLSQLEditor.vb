@@ -380,7 +380,7 @@ Public Class DLSQLEditor
 
 
 #Region "Search toolbar Events"
-    Private Sub btnNavNext_Click(sender As Object, e As MouseEventArgs) Handles btnFindHighlight.ButtonClick, btnFindHighlight.Click
+    Private Sub btnFindHighlight_Click(sender As Object, e As MouseEventArgs) Handles btnFindHighlight.ButtonClick, btnFindHighlight.Click
         __find()
     End Sub
 
@@ -391,7 +391,7 @@ Public Class DLSQLEditor
     Private Sub txtSearch_TextChanged(sender As Object, e As EventArgs) Handles txtSearch.TextChanged
     End Sub
 
-    Private Sub btnNavNext_Click(sender As Object, e As EventArgs) Handles btnFindHighlight.Click, btnFindHighlight.ButtonClick
+    Private Sub btnFindHighlight_Click(sender As Object, e As EventArgs) Handles btnFindHighlight.Click, btnFindHighlight.ButtonClick
     End Sub
 
 #End Region

@@ -131,7 +131,7 @@ Public Class DLSqlObjectSearch
         End If
     End Sub
 
-    Private Sub DlAlphaButton1_ButtonClick(sender As Object, e As Windows.Forms.MouseEventArgs) Handles btnSearch.ButtonClick
+    Private Sub btnSearch_ButtonClick(sender As Object, e As Windows.Forms.MouseEventArgs) Handles btnSearch.ButtonClick
         ' Raised before the search starts, so a host handler can set RepositorySqlMultiplierObject
         ' first. The Enter key path does not raise it.
         RaiseEvent SearchSendMtp()

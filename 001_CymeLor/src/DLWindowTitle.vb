@@ -792,7 +792,7 @@ Public Class DLWindowTitle
     ''' With OverrideAutoEvent_Close the click only raises Close_MouseClick. Otherwise the form
     ''' closes, or a docking window's parent is hidden, before the event is raised.
     ''' </summary>
-    Private Sub btnClose_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click,
+    Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click,
         btnClose.ButtonClick
         Try
             If Not _OverrideAutoEvent_Close Then
@@ -823,7 +823,7 @@ Public Class DLWindowTitle
             _SetDockIcon()
         End If
     End Sub
-    Private Sub btnMaxRestore_Click_1(ByVal sender As Object, ByVal e As EventArgs) Handles btnMaxRestore.Click, btnMaxRestore.ButtonClick, GradientAnimation1.MouseDoubleClick
+    Private Sub btnMaxRestore_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnMaxRestore.Click, btnMaxRestore.ButtonClick, GradientAnimation1.MouseDoubleClick
         _HandleMaxClickOrDoubleClick()
     End Sub
     ''' <summary>
@@ -892,7 +892,7 @@ Public Class DLWindowTitle
             ReportError(ex)
         End Try
     End Sub
-    Private Sub btnMinimize_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMinimize.Click, btnMinimize.ButtonClick
+    Private Sub btnMinimize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMinimize.Click, btnMinimize.ButtonClick
         ' Minimize does nothing for a docking window.
         If Not _IsDockingWindow Then Me.ParentForm.WindowState = FormWindowState.Minimized
     End Sub

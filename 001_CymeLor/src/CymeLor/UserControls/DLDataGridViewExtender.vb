@@ -87,7 +87,7 @@ Namespace CymeLor.UserControls
             Next col
         End Sub
 
-        Private Sub DataGridView1_MouseDown(sender As Object, e As MouseEventArgs) Handles MyBase.MouseDown
+        Private Sub DLDataGridViewExtender_MouseDown(sender As Object, e As MouseEventArgs) Handles MyBase.MouseDown
             'Get the item clicked
 
             Try
@@ -114,7 +114,7 @@ Namespace CymeLor.UserControls
 
         End Sub
 
-        Private Sub DataGridView1_ColumnHeaderMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles MyBase.ColumnHeaderMouseClick
+        Private Sub DLDataGridViewExtender_ColumnHeaderMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles MyBase.ColumnHeaderMouseClick
             Try
                 Dim col As DataGridViewColumn
 
@@ -135,18 +135,18 @@ Namespace CymeLor.UserControls
             Next col
         End Sub
 
-        Private Sub DataGridView1_DataBindingComplete(sender As Object, e As DataGridViewBindingCompleteEventArgs) Handles MyBase.DataBindingComplete
+        Private Sub DLDataGridViewExtender_DataBindingComplete(sender As Object, e As DataGridViewBindingCompleteEventArgs) Handles MyBase.DataBindingComplete
 
         End Sub
 
-        Private Sub DataGridView1_ColumnAdded(sender As Object, e As DataGridViewColumnEventArgs) Handles MyBase.ColumnAdded
+        Private Sub DLDataGridViewExtender_ColumnAdded(sender As Object, e As DataGridViewColumnEventArgs) Handles MyBase.ColumnAdded
             ' While AutoExtendFieldSize is True, every added column sizes to its displayed cells.
             If AutoExtendFieldSize AndAlso e.Column.AutoSizeMode <> DataGridViewAutoSizeColumnMode.DisplayedCells Then
                 e.Column.AutoSizeMode = DataGridViewAutoSizeColumnMode.DisplayedCells
             End If
         End Sub
 
-        Private Sub DataGridView1_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles MyBase.DataError
+        Private Sub DLDataGridViewExtender_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles MyBase.DataError
             ReportError(e.Exception, "DataGrid.DataError", LogSeverity_Enum.ERROR_, Not GridErrorReported)
             ' Once set, this flag is never reset.
             GridErrorReported = True
@@ -215,7 +215,7 @@ Namespace CymeLor.UserControls
         End Sub
 
 
-        Private Sub DataGridView1_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles MyBase.CellFormatting
+        Private Sub DLDataGridViewExtender_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles MyBase.CellFormatting
             Try
 
                 If Not ColumnColors Is Nothing Then
@@ -251,7 +251,7 @@ Namespace CymeLor.UserControls
             End Try
         End Sub
 
-        Private Sub DataGridView1_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles MyBase.CellValueChanged
+        Private Sub DLDataGridViewExtender_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles MyBase.CellValueChanged
             Try
                 If AutoExtendFieldSize Then
                     Dim val As String = Me.Item(e.ColumnIndex, e.RowIndex).Value
