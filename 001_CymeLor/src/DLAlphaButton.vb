@@ -470,8 +470,6 @@ Public Class DLAlphaButton
 
     Private Sub _setDynamicFontSize()
         If (_dynamicFontSize) Then
-            Dim fSize As Double = CalcFontSizeByLabelHeight(btnButton.Height, btnButton.Font)
-
             ' Only the family name and size carry over. The new font takes the Font constructor's
             ' default Regular style and point unit.
             btnButton.Font = New System.Drawing.Font(btnButton.Font.Name, CalcFontSizeByLabelHeight(btnButton.Height, btnButton.Font))
@@ -751,16 +749,13 @@ Public Class DLAlphaButton
             ' Keyboard clicks pass Nothing as the MouseEventArgs, so ButtonClick handlers must
             ' allow e to be Nothing. In every ButtonClick, sender is the inner btnButton and not
             ' this control.
-            Dim args As MouseEventArgs = Nothing
-
-            RaiseEvent ButtonClick(sender, args)
+            RaiseEvent ButtonClick(sender, Nothing)
 
 
         ElseIf e.KeyCode() = Keys.Escape And DialogResult = Windows.Forms.DialogResult.Cancel Then
             ' Escape raises ButtonClick only when DialogResult is Cancel. Unlike Enter, it ignores
             ' EnterActsLikeLeftClick and Enabled.
-            Dim args As MouseEventArgs = Nothing
-            RaiseEvent ButtonClick(sender, args)
+            RaiseEvent ButtonClick(sender, Nothing)
         End If
 
     End Sub

@@ -95,13 +95,9 @@ Public Class DLDebugConsole
     End Sub
 
     Private Function ColorSetNegative(InColor As Color) As Color
-        Dim ThisR = InColor.R
-        Dim ThisG = InColor.G
-        Dim ThisB = InColor.B
-
         ' Abs(x - 255) equals 255 - x. For example, (30,144,255) becomes (225,111,0). Alpha is
         ' kept, and inverting twice restores the colour.
-        Return Color.FromArgb(InColor.A, (Math.Abs(ThisR - 255)), (Math.Abs(ThisG - 255)), (Math.Abs(ThisB - 255)))
+        Return Color.FromArgb(InColor.A, Math.Abs(InColor.R - 255), Math.Abs(InColor.G - 255), Math.Abs(InColor.B - 255))
     End Function
 
     Private Sub InverseBackColor()

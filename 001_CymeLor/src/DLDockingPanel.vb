@@ -33,8 +33,7 @@ Public Class DLDockingPanel
 
     Public Property TitleFont As Font
         Get
-            Dim myfont As Font = DlWindowTitle1.TitleFont
-            Return myfont
+            Return DlWindowTitle1.TitleFont
         End Get
         Set(ByVal value As Font)
             DlWindowTitle1.TitleFont = value
@@ -58,8 +57,7 @@ Public Class DLDockingPanel
 
     Public Property DynamicTitleSize As Boolean
         Get
-            Dim myvar As Boolean = DlWindowTitle1.DynamicTitleSize
-            Return myvar
+            Return DlWindowTitle1.DynamicTitleSize
         End Get
         Set(ByVal value As Boolean)
             DlWindowTitle1.DynamicTitleSize = value
@@ -68,8 +66,7 @@ Public Class DLDockingPanel
 
     Public Property Icon As Icon
         Get
-            Dim myicon As Icon = DlWindowTitle1.Icon
-            Return myicon
+            Return DlWindowTitle1.Icon
         End Get
         Set(ByVal value As Icon)
             DlWindowTitle1.Icon = value

@@ -30,8 +30,7 @@ Public Class DLLabelText
 
     Public Property ScrollBars() As System.Windows.Forms.ScrollBars
         Get
-            Dim myscrollbars As System.Windows.Forms.ScrollBars = txtValue.ScrollBars
-            Return myscrollbars
+            Return txtValue.ScrollBars
         End Get
         Set(ByVal value As System.Windows.Forms.ScrollBars)
             txtValue.ScrollBars = value
@@ -40,8 +39,7 @@ Public Class DLLabelText
 
     Public Property TextPosition() As TextPositionEnum
         Get
-            Dim myposition As TextPositionEnum = _TextPosition
-            Return myposition
+            Return _TextPosition
         End Get
         Set(ByVal value As TextPositionEnum)
             ' No relayout happens here. The new position takes effect on the next Paint or
@@ -54,8 +52,7 @@ Public Class DLLabelText
 
     Public Property LabelTextSpaceBuffer() As Integer
         Get
-            Dim mybuffer As Integer = _LabelTextSpaceBuffer
-            Return mybuffer
+            Return _LabelTextSpaceBuffer
         End Get
         Set(ByVal value As Integer)
             ' This is the pixel gap between the caption and the box, and also the right margin.
@@ -68,8 +65,7 @@ Public Class DLLabelText
 
     Public Property LabelValue() As String
         Get
-            Dim mylabel As String = lblName.Text
-            Return mylabel
+            Return lblName.Text
         End Get
         Set(ByVal value As String)
             ' The label auto-sizes, so the box is moved on the next Paint to follow the new
@@ -111,8 +107,7 @@ Public Class DLLabelText
 
     Public Property MultiLine() As Boolean
         Get
-            Dim mymultiline As Boolean = txtValue.Multiline
-            Return mymultiline
+            Return txtValue.Multiline
         End Get
         Set(ByVal value As Boolean)
             txtValue.Multiline = value

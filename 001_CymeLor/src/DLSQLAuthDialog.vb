@@ -1039,8 +1039,6 @@ Partial Public Class DLSQLAuthDialog
                 DT_Servers = Nothing
             End If
 
-            Dim server As SmoApplication = New SmoApplication()
-
             If DT_Servers Is Nothing Then
                 Select Case prp_ConnectionSettings.Server_Type
                     Case SQLLibConnectionSettings.Server_Type_Enum.SQL_Server_Type

@@ -290,7 +290,6 @@ Public Class DLSQLAuthDialogClass
 			' Without bClearExisting, a table from an earlier scan is kept and no new scan is
 			' made.
 			If bClearExisting Then DT_Servers = Nothing
-			Dim server As New SmoApplication
 
 			If DT_Servers Is Nothing Then
 				' Server types other than these two leave DT_Servers as Nothing.

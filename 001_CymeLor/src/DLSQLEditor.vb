@@ -346,7 +346,7 @@ Public Class DLSQLEditor
             While iFind > 0
                 If iFind > 0 Then
                     iResult += 1
-                    Dim m As New ICSharpCode.TextEditor.Document.TextMarker(((iFind) - 1) + 0, Len(sText), ICSharpCode.TextEditor.Document.TextMarkerType.SolidBlock, System.Drawing.Color.Yellow)
+                    Dim m As New ICSharpCode.TextEditor.Document.TextMarker(iFind - 1, Len(sText), ICSharpCode.TextEditor.Document.TextMarkerType.SolidBlock, System.Drawing.Color.Yellow)
                     .Document.MarkerStrategy.AddMarker(m)
                 End If
                 iFind = InStr(iFind + 1, texto.ToLower, sText.ToLower)

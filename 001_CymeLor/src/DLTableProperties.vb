@@ -25,8 +25,7 @@ Public Class DLTableProperties
 
     Property IncludeWindowHeader As Boolean
         Get
-            Dim iR As Boolean = DlWindowTitle2.Visible
-            Return iR
+            Return DlWindowTitle2.Visible
 
         End Get
         Set(value As Boolean)
@@ -373,7 +372,6 @@ Public Class DLTableProperties
                 Dim lbl_References As String = ""
 
                 For Each r In sourceds.Tables(4).Rows
-                    lbl_References = ""
                     lbl_References = r("RefObject") & " (" & r("type_desc") & ")"
                     ndLabel_Dependencies.Nodes.Add(lbl_References)
                 Next

@@ -193,7 +193,6 @@ Public Class DLTableViewer
             ' Both a connection and a statement are required. Without them nothing is queried and
             ' False is returned.
             If Not SqlLibConnection Is Nothing And Not SqlStatement Is Nothing Then
-                If dt Is Nothing Then dt = New DataTable
                 ' Replaces dt with the table returned by the query. Remove Filter later acts on
                 ' this instance.
                 dt = SqlLibConnection.OpenDataTable(SqlStatement, "", -1, outputErrors, Nothing, False)
@@ -215,7 +214,6 @@ Public Class DLTableViewer
 
     Public Function ShowTable(ByVal theDataTable As DataTable) As Boolean
         Try
-            If dt Is Nothing Then dt = New DataTable
             ' Shows the caller's table as it is, and dt points to the same instance.
             dt = theDataTable
             DataGridView1.DataSource = theDataTable
@@ -290,9 +288,7 @@ Public Class DLTableViewer
                         ' Equal Min and Max leave no usable divisor, so the conversion throws and
                         ' the Catch below reports it.
                         cpos = (e.Value - cv.MinValue) * 100 / (cv.MaxValue - cv.MinValue) '<-- position in 0-100 ranges
-                        Dim cc As Color
-                        cc = fx.CalcColorDiffFull(cv.Color1, cv.Color2, cpos)
-                        e.CellStyle.BackColor = cc
+                        e.CellStyle.BackColor = fx.CalcColorDiffFull(cv.Color1, cv.Color2, cpos)
                     End If
                 Next
             End If

@@ -484,7 +484,6 @@ Public Class DLWindowTitle
         If e.Button = System.Windows.Forms.MouseButtons.Left AndAlso Not _busy Then
             _busy = True
             Try
-                Dim form As Form = Me.ParentForm
                 _mouseDown = True
                 _ShakeTimerEnableDisable(True)
                 ' The down point is kept in caption coordinates. Because the caption moves with
@@ -1004,8 +1003,7 @@ Public Class DLWindowTitle
     Private Sub btnWindowMenu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnWindowMenu.Click, btnWindowMenu.ButtonClick, GradientAnimation1.MouseImageClick
         Try 'Windows Menu (Under move button)
             If Not btnWindowMenu.ContextMenuStrip Is Nothing Then
-                Dim v As New Point(0, 0)
-                v = CType(sender, Object).Location
+                Dim v As Point = sender.Location
                 btnWindowMenu.ContextMenuStrip.Show(sender, v, ToolStripDropDownDirection.BelowLeft)
             End If
 

@@ -114,7 +114,6 @@ Public Class DLSqlServerObjectList
                ' "z" never equals a real key because real keys start with "db:", so the first row
                ' always runs the lookup.
                Dim lastExpType As String = "z"
-               Dim lastExpSchema As String = ""
                Dim lastExpSchema2 As String = "z"
 
                Dim myDatabaseKey, myTypeKey, mySchemaKey As String
@@ -164,8 +163,7 @@ Public Class DLSqlServerObjectList
                         mySchema = sysobj_Tree.Nodes.Find(mySchemaKey, True)
                         If mySchema.Length = 0 Then
                            ReDim mySchema(0)
-                           Dim imageKey = "schema"
-                           mySchema(0) = setupNode(mySchemaKey, myRow("schema"), imageKey)
+                           mySchema(0) = setupNode(mySchemaKey, myRow("schema"), "schema")
                            sysobj_Tree.Nodes(myDatabaseKey).Nodes(myTypeKey).Nodes.Add(mySchema(0))
                         End If
 

@@ -237,8 +237,7 @@ Namespace CymeLor.UserControls
                                 ' MinValue and MaxValue makes that conversion throw, and the catch
                                 ' below logs it.
                                 Dim inc As Long = ((e.Value - ssc.MinValue) * 100) / (ssc.MaxValue - ssc.MinValue)
-                                Dim clr As Color = fx.CalcColorDiffFull(ssc.Color1, ssc.Color2, inc)
-                                e.CellStyle.BackColor = clr
+                                e.CellStyle.BackColor = fx.CalcColorDiffFull(ssc.Color1, ssc.Color2, inc)
                             End If
                         End If
                     Next ssc

@@ -234,7 +234,6 @@ Public Class DLTreeViewExtender
         ' used. Passing Color.Empty explicitly gives the same result.
         If BackColor = Nothing Then BackColor = Color.Red
         If ForeColor = Nothing Then ForeColor = Color.White
-        Dim BlankImage As Bitmap = theImage.Clone
         Return fx.embedNumberInIcon(thenumber, theImage, BackColor, ForeColor, Nothing)
     End Function
 
@@ -638,9 +637,7 @@ Public Class DLTreeViewExtender
     ''' Only the family is kept. The new Font is Regular in points, so bold or italic is dropped.
     ''' </summary>
     Public Sub setFontSize(ByVal newSize As Single)
-        Dim aFF As FontFamily = Me.Font.FontFamily
-        Dim newFont As New Font(aFF, newSize)
-        Me.Font = newFont
+        Me.Font = New Font(Me.Font.FontFamily, newSize)
     End Sub
 
     Private TNC As New List(Of TreeNode)
@@ -667,8 +664,7 @@ Public Class DLTreeViewExtender
     ''' same parent. Example: indices 2 and 5 give 3.
     ''' </summary>
     Public Function NodeDistance(ByVal node1 As TreeNode, ByVal node2 As TreeNode) As Integer
-        Dim currentindex = node1.Index
-        Return node2.Index - currentindex
+        Return node2.Index - node1.Index
     End Function
 
 #End Region
@@ -892,8 +888,7 @@ Public Class DLTreeViewExtender
             Dim idx As Integer = 0
             Dim expandedList As List(Of TreeNode) = Me.GetAllExpandedNodes(Me.Nodes)
             For Each xNode As TreeNode In Me.Nodes
-                Dim clonedNode As New TreeNode
-                clonedNode = xNode.Clone
+                Dim clonedNode As TreeNode = xNode.Clone
 
                 ' Expanded state is matched by Name against nodes at any depth, but only the
                 ' top-level clone gets Expand called here.
