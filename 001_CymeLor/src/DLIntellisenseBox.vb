@@ -187,10 +187,10 @@ Public Class DLIntellisenseBox
     'TextBox property
     Public Property TextBoxHost As TextBox
         Get
-            Return Me.__textBoxHost
+            Return Me._textBoxHost
         End Get
         Set(value As TextBox)
-            Me.__textBoxHost = value
+            Me._textBoxHost = value
         End Set
     End Property
 
@@ -198,8 +198,8 @@ Public Class DLIntellisenseBox
     ''' Assigning a new box through TextBoxHost moves these handlers from the old box to the new
     ''' one.
     ''' </summary>
-    Private WithEvents __textBoxHost As TextBox
-    Private Sub __textBoxHost_KeyDown(sender As Object, e As KeyEventArgs) Handles __textBoxHost.KeyDown
+    Private WithEvents _textBoxHost As TextBox
+    Private Sub _textBoxHost_KeyDown(sender As Object, e As KeyEventArgs) Handles _textBoxHost.KeyDown
         If e.KeyCode = Keys.Down Then
             If Me.ListView1.Items.Count > 0 Then
                 Me.SelectNextItem()
@@ -215,38 +215,38 @@ Public Class DLIntellisenseBox
             ' An empty value leaves the typed text alone, but the list still hides. The caret goes
             ' to the end of the inserted text.
             If lastSelectedValue <> "" Then
-                Me.__textBoxHost.Text = Me.lastSelectedValue
-                Me.__textBoxHost.SelectionStart = Me.__textBoxHost.TextLength
+                Me._textBoxHost.Text = Me.lastSelectedValue
+                Me._textBoxHost.SelectionStart = Me._textBoxHost.TextLength
 
             End If
             Me.Hide()
         End If
         If e.KeyCode = Keys.Escape Then
             ' Lets a later Enter keep the typed text unless another row is highlighted first.
-            Me.lastSelectedValue = Me.__textBoxHost.Text
+            Me.lastSelectedValue = Me._textBoxHost.Text
             Me.Hide()
         End If
     End Sub
 
     Private Sub _hostPopup()
-        If Me.__textBoxHost IsNot Nothing Then
+        If Me._textBoxHost IsNot Nothing Then
             Dim os As Point
             ' Example: a host at Left 10, Top 30, Height 23 inside a parent at Left 100 gives
             ' (124, 53). The host must have a parent.
-            os.X = Me.__textBoxHost.Left + Me.__textBoxHost.Parent.Left + 14
-            os.Y = Me.__textBoxHost.Top + Me.__textBoxHost.Height
-            Me.Popup(Me.__textBoxHost.Text, os)
+            os.X = Me._textBoxHost.Left + Me._textBoxHost.Parent.Left + 14
+            os.Y = Me._textBoxHost.Top + Me._textBoxHost.Height
+            Me.Popup(Me._textBoxHost.Text, os)
         End If
     End Sub
-    Private Sub __textBoxHost_LostFocus(sender As Object, e As EventArgs) Handles __textBoxHost.LostFocus
+    Private Sub _textBoxHost_LostFocus(sender As Object, e As EventArgs) Handles _textBoxHost.LostFocus
         ' A press on the list takes the focus from the host while the pointer is over the list; the
         ' list stays, so that the click can report its row.
         If Not Me.ClientRectangle.Contains(Me.PointToClient(Cursor.Position)) Then Me.Hide()
     End Sub
 
-    Private Sub __textBoxHost_TextChanged(sender As Object, e As EventArgs) Handles __textBoxHost.TextChanged
+    Private Sub _textBoxHost_TextChanged(sender As Object, e As EventArgs) Handles _textBoxHost.TextChanged
         ' Emptying the box neither hides nor refilters the list.
-        If Me.__textBoxHost.Text <> "" Then
+        If Me._textBoxHost.Text <> "" Then
             _hostPopup()
         End If
     End Sub

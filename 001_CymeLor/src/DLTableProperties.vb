@@ -114,7 +114,7 @@ Public Class DLTableProperties
             End If
 
 
-            Dim lastError As String = ""
+            Dim nodeText As String = ""
 
             ' Five result tables are read: 0 is one summary row, 1 the columns, 2 the indexes, 3
             ' the index-column pairs and 4 the referencing objects. Only the count of tables is
@@ -144,11 +144,11 @@ Public Class DLTableProperties
                 Dim DataSizePercentage As Double = 0
 
 
-                Dim TS As String = "Total Size: " & getBestSizeUnit(sourceds.Tables(0).Rows(0)("Total_size_in_k"), 2)
-                Dim ndTotalDataSize As TreeNode = trvextender.Nodes.Add(TS)
+                Dim totalSizeText As String = "Total Size: " & getBestSizeUnit(sourceds.Tables(0).Rows(0)("Total_size_in_k"), 2)
+                Dim ndTotalDataSize As TreeNode = trvextender.Nodes.Add(totalSizeText)
                 ndTotalDataSize.ForeColor = Color.Blue
 
-                Dim DS As String = "Data Size: " & getBestSizeUnit(sourceds.Tables(0).Rows(0)("Data_size_in_k"), 2)
+                Dim dataSizeText As String = "Data Size: " & getBestSizeUnit(sourceds.Tables(0).Rows(0)("Data_size_in_k"), 2)
 
 
                 ' Guards the division when the table has no allocated space; 750 kb of data in a
@@ -159,9 +159,9 @@ Public Class DLTableProperties
                     DataSizePercentage = 0
                 End If
 
-                trvextender.Nodes.Add(DS & " (" & Math.Round(DataSizePercentage, 2) & "%)")
+                trvextender.Nodes.Add(dataSizeText & " (" & Math.Round(DataSizePercentage, 2) & "%)")
 
-                Dim IS_ As String = "Index Size: " & getBestSizeUnit(sourceds.Tables(0).Rows(0)("Index_size_in_k"), 2)
+                Dim indexSizeText As String = "Index Size: " & getBestSizeUnit(sourceds.Tables(0).Rows(0)("Index_size_in_k"), 2)
 
                 If sourceds.Tables(0).Rows(0)("Total_size_in_k") > 0 Then
                     DataSizePercentage = (sourceds.Tables(0).Rows(0)("Index_size_in_k") * 100) / sourceds.Tables(0).Rows(0)("Total_size_in_k")
@@ -169,8 +169,8 @@ Public Class DLTableProperties
                     DataSizePercentage = 0
                 End If
 
-                IS_ &= " (" & Math.Round(DataSizePercentage, 2) & "%)"
-                trvextender.Nodes.Add(IS_)
+                indexSizeText &= " (" & Math.Round(DataSizePercentage, 2) & "%)"
+                trvextender.Nodes.Add(indexSizeText)
 
 
                 ' The average needs both a total size and at least one row, so empty tables get no
@@ -230,25 +230,25 @@ Public Class DLTableProperties
                 ' Builds each column as "Name: type (size) NULL" and lists under it the indexes it
                 ' belongs to.
                 For Each r In sourceds.Tables(1).Rows
-                    lastError = r("ColumnName") & ": " & r("DataType")
+                    nodeText = r("ColumnName") & ": " & r("DataType")
 
                     ' Contains also matches nvarchar. A size of zero or less is shown as "(max)".
                     If r("DataType").ToString.Contains("varchar") Or r("DataType").ToString.Contains("varbinary") Then
                         If r("DataSize") > 0 Then
-                            lastError += " (" & r("DataSize") & ")"
+                            nodeText += " (" & r("DataSize") & ")"
                         Else
-                            lastError += " (max)"
+                            nodeText += " (max)"
                         End If
                     End If
 
                     If r("is_nullable") = 1 Then
-                        lastError = lastError & " NULL"
+                        nodeText = nodeText & " NULL"
                     Else
-                        lastError = lastError & " NOT NULL"
+                        nodeText = nodeText & " NOT NULL"
                     End If
 
 
-                    ndColumn = ndLabel_Columns.Nodes.Add(lastError)
+                    ndColumn = ndLabel_Columns.Nodes.Add(nodeText)
                     Dim iconString As String = "columns"
 
                     If (r("is_partitioning_column") = 1) Then
@@ -289,7 +289,7 @@ Public Class DLTableProperties
                 ' Builds one node per index with its file group and size, and under it the key and
                 ' included columns.
                 For Each r In sourceds.Tables(2).Rows
-                    lastError = ""
+                    nodeText = ""
                     Dim IndexSizeStr As String = "Size: "
 
                     If Not Convert.IsDBNull(r("IndexSize_kb")) Then
@@ -306,12 +306,12 @@ Public Class DLTableProperties
 
                     ' An index row with no name is labelled as the heap.
                     If r("IndexName").ToString = "" Then
-                        lastError = "HEAP"
+                        nodeText = "HEAP"
                     End If
 
-                    lastError += r("IndexName") & ", " & r("IndexType") & ", On FileGroup:" & sqlLibControl.IsNullDb(r("OnFileGroup"), "N/A") & ", " & IndexSizeStr
+                    nodeText += r("IndexName") & ", " & r("IndexType") & ", On FileGroup:" & sqlLibControl.IsNullDb(r("OnFileGroup"), "N/A") & ", " & IndexSizeStr
 
-                    ndIndex = ndLabel_Indexes.Nodes.Add(lastError)
+                    ndIndex = ndLabel_Indexes.Nodes.Add(nodeText)
                     ndIndex.ImageKey = "index"
                     ndIndex.SelectedImageKey = ndIndex.ImageKey
 

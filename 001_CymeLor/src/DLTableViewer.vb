@@ -357,7 +357,7 @@ Public Class DLTableViewer
         handleCloseRequest()
     End Sub
 
-    Private Sub RemoveByValue(ByVal fieldName As String, ByVal val As String)
+    Private Sub FilterByValue(ByVal fieldName As String, ByVal val As String)
         Try
             Dim sourceDataTable As DataTable
             ' Throws if the grid is not bound to a DataTable. The Catch reports it and leaves the
@@ -380,7 +380,7 @@ Public Class DLTableViewer
                 ' A DBNull cell sets no filter. Only the first selected cell is used.
                 If Not IsDBNull(val) Then
                     Dim sColumnName As String = DataGridView1.Columns(DataGridView1.SelectedCells(0).ColumnIndex).Name
-                    RemoveByValue(sColumnName, val)
+                    FilterByValue(sColumnName, val)
                 End If
             End If
 

@@ -72,7 +72,7 @@ Public Class DLWindowResizer
                 If e.Button = Windows.Forms.MouseButtons.Left Then
                     If Not _busy Then
                         _busy = True
-                        Dim _resized As Boolean = False
+                        Dim resized As Boolean = False
                         Try
                             If _theParent IsNot Nothing Then
                                 ' _theParent is an Object, so these members are resolved at run
@@ -87,14 +87,14 @@ Public Class DLWindowResizer
                                         ' Each axis is checked against MinimumSize separately, so
                                         ' one axis can stop while the other keeps changing.
                                         If .MinimumSize.Width <= .Width + dx Then
-                                            .Width += dx : _resized = True
+                                            .Width += dx : resized = True
                                         End If
                                         If .MinimumSize.Height <= .Height + dy Then
-                                            .Height += dy : _resized = True
+                                            .Height += dy : resized = True
                                         End If
                                     End If
-                                    If _resized And MoveRefresh Then .Refresh()
-                                    If _resized And MoveDoEvents Then Application.DoEvents()
+                                    If resized And MoveRefresh Then .Refresh()
+                                    If resized And MoveDoEvents Then Application.DoEvents()
                                 End With
                             End If
                         Catch ex As Exception

@@ -1041,12 +1041,12 @@ Public Class DLWindowTitle
     ''' bIsAnimating stops the loop at its next step.
     ''' </summary>
     Private Sub AnimateControlAlpha(WhichControl As ARControlsWrapper.GradientCaptionWrapper, StartPoint As Integer, EndPoint As Integer, Optional WhichButtons() As Ascend.Windows.Forms.GradientNavigationButton = Nothing)
-        Dim bIncreamenting As Integer = 0 '+1
+        Dim Direction As Integer = 0 '+1
         Dim Counter As Integer = 0
         Dim j As Integer = 0
         bIsAnimating = True
-        If StartPoint > EndPoint Then bIncreamenting = -1 Else bIncreamenting = 1
-        For Counter = StartPoint To EndPoint Step bIncreamenting
+        If StartPoint > EndPoint Then Direction = -1 Else Direction = 1
+        For Counter = StartPoint To EndPoint Step Direction
             If Not bIsAnimating Then Exit For
             If Counter >= 0 And Counter <= 255 Then
                 WhichControl.Alpha = Counter
@@ -1131,7 +1131,7 @@ Public Class DLWindowTitle
         ' Starts the reverse blend only when the icon is still partly highlighted and no blend is
         ' running.
         If AnimationBlendPR > 0 And Not AnimationTimer.Enabled Then
-            IconAnimationDirection = IconAnimationDirectionEnum.HighlighToRegular
+            IconAnimationDirection = IconAnimationDirectionEnum.HighlightToRegular
             AnimationTimer.Enabled = True
         End If
     End Sub
@@ -1259,7 +1259,7 @@ Public Class DLWindowTitle
     Private Enum IconAnimationDirectionEnum
         None = 0
         RegularToHighlight = 1
-        HighlighToRegular = 2
+        HighlightToRegular = 2
     End Enum
 
     Private IconAnimationDirection As IconAnimationDirectionEnum = IconAnimationDirectionEnum.None
@@ -1294,7 +1294,7 @@ Public Class DLWindowTitle
                     IconAnimationDirection = IconAnimationDirectionEnum.None
                     AnimationTimer.Enabled = False
                 End If
-            Case IconAnimationDirectionEnum.HighlighToRegular
+            Case IconAnimationDirectionEnum.HighlightToRegular
 
                 If DynamicAnimationSpeed Then
                     If (AnimationBlendPR > 80) Then
@@ -1372,13 +1372,13 @@ Public Class DLWindowTitle
 
     Private Sub GradientAnimation1_MouseImageLeave() Handles GradientAnimation1.MouseImageLeave
         If (_Icon IsNot Nothing And _IconMouseOver IsNot Nothing) Then
-            IconAnimationDirection = IconAnimationDirectionEnum.HighlighToRegular
+            IconAnimationDirection = IconAnimationDirectionEnum.HighlightToRegular
             AnimationTimer.Enabled = True
         End If
     End Sub
     Private Sub DLWindowTitle_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseLeave
         If AnimationBlendPR > 0 And Not AnimationTimer.Enabled Then
-            IconAnimationDirection = IconAnimationDirectionEnum.HighlighToRegular
+            IconAnimationDirection = IconAnimationDirectionEnum.HighlightToRegular
             AnimationTimer.Enabled = True
         End If
     End Sub

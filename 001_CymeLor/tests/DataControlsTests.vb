@@ -121,7 +121,7 @@ Public Class DLTreeViewExtenderTests
 
         Dim p As Point = tree.PointToClient(screenPointOf(tree.Nodes(0)))
         raise("OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0))
-        Dim holdTimer As Timer = CType(field("__swTimer").GetValue(tree), Timer) ' a WithEvents field keeps its value under a second underscore
+        Dim holdTimer As Timer = CType(field("__dragHoldTimer").GetValue(tree), Timer) ' a WithEvents field keeps its value under a second underscore
         Assert.True(holdTimer.Enabled)
         raise("OnMouseLeave", EventArgs.Empty)
         Assert.False(holdTimer.Enabled)
@@ -129,7 +129,7 @@ Public Class DLTreeViewExtenderTests
         tree.WR = New GalteZa.Common.DLProjectWrapper
         raise("OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0))
         tree.SelectedNode = Nothing
-        Invoke(tree, "_swTimer_Tick", holdTimer, EventArgs.Empty)
+        Invoke(tree, "_dragHoldTimer_Tick", holdTimer, EventArgs.Empty)
         Assert.False(holdTimer.Enabled)
 
         raise("OnNodeMouseHover", New TreeNodeMouseHoverEventArgs(tree.Nodes(0)))

@@ -110,11 +110,11 @@ Public Class DLSqlServerObjectList
                Dim mysqllib = SqlLibObject
                mysqllib.EnableSmartAzureSyntaxFilter = True
                Dim sysobjects_dv As DataTable = mysqllib.GetObjects(AllDatabases)
-               Dim lastExpDatabase As String = ""
+               Dim lastDatabaseKey As String = ""
                ' "z" never equals a real key because real keys start with "db:", so the first row
                ' always runs the lookup.
-               Dim lastExpType As String = "z"
-               Dim lastExpSchema2 As String = "z"
+               Dim lastTypeKey As String = "z"
+               Dim lastSchemaKey As String = "z"
 
                Dim myDatabaseKey, myTypeKey, mySchemaKey As String
 
@@ -128,13 +128,13 @@ Public Class DLSqlServerObjectList
                   ' Comparing with the previous row's key skips the recursive Find while rows of
                   ' the same database follow one another. Find still covers rows that arrive out
                   ' of order.
-                  If myDatabaseKey <> lastExpDatabase Then
+                  If myDatabaseKey <> lastDatabaseKey Then
                      myDatabase = sysobj_Tree.Nodes.Find(myDatabaseKey, True)
                      If myDatabase.Length = 0 Then
                         ReDim myDatabase(0)
                         myDatabase(0) = setupNode(myDatabaseKey, myRow("database_name"), "database", "database")
                         sysobj_Tree.Nodes.Add(myDatabase(0))
-                        lastExpDatabase = myDatabaseKey
+                        lastDatabaseKey = myDatabaseKey
                      End If
                   End If
 
@@ -142,7 +142,7 @@ Public Class DLSqlServerObjectList
                   ' Node names form a path so that Find and the Nodes(key) indexer can locate
                   ' parents, e.g. "db:master/t:USER_TABLE", then "…/sch:dbo" and "…/o:dbo.Orders".
                   myTypeKey = myDatabaseKey & "/t:" & myRow("type_desc")
-                  If myTypeKey <> lastExpType Then
+                  If myTypeKey <> lastTypeKey Then
                      Dim imageKey = convertTypeToImageKey(CStr(myRow("type_desc")), True)
                      myType = sysobj_Tree.Nodes.Find(myTypeKey, True)
                      If myType.Length = 0 Then
@@ -154,12 +154,12 @@ Public Class DLSqlServerObjectList
                         sysobj_Tree.Nodes(myDatabaseKey).Nodes.Add(myType(0))
                      End If
 
-                     lastExpType = myTypeKey
+                     lastTypeKey = myTypeKey
                   End If
 
                   If TreeFillStyle = TreeFillStyleEnum.TreeFillStyleSchemaLead Then
                      mySchemaKey = myTypeKey & "/sch:" & myRow("schema")
-                     If mySchemaKey <> lastExpSchema2 Then
+                     If mySchemaKey <> lastSchemaKey Then
                         mySchema = sysobj_Tree.Nodes.Find(mySchemaKey, True)
                         If mySchema.Length = 0 Then
                            ReDim mySchema(0)
@@ -167,7 +167,7 @@ Public Class DLSqlServerObjectList
                            sysobj_Tree.Nodes(myDatabaseKey).Nodes(myTypeKey).Nodes.Add(mySchema(0))
                         End If
 
-                        lastExpSchema2 = mySchemaKey
+                        lastSchemaKey = mySchemaKey
                      End If
                   End If
                   Dim imageKey2 = convertTypeToImageKey(CStr(myRow("type_desc")), False)

@@ -145,7 +145,7 @@ Public Class DLTreeViewExtender
 
     Public Property HighlightWrappedTextLeftString As String = "("
     Public Property HighlightWrappedTextRightString As String = ")"
-    Private WithEvents _swTimer As Windows.Forms.Timer
+    Private WithEvents _dragHoldTimer As Windows.Forms.Timer
     Private WithEvents _animationTimer As New Windows.Forms.Timer
     Private _DraggedNode As TreeNode = Nothing
     Private _HoverNode As TreeNode = Nothing
@@ -427,11 +427,11 @@ Public Class DLTreeViewExtender
     ''' Used to find and optionally highlight and expand nodes that match a particular text string value.  <br />Values that can be searched
     ''' include the value of the node name, text, or tag properties.  <br />
     '''  <br />
-    ''' This code will locate and add any node matching the SearchString value to the TNC treenode list object.
+    ''' This code will locate and add any node matching the SearchString value to the _FoundNodes treenode list object.
     ''' If highLightResults is set to true, the background color of any node matching the Find_String object value
     ''' is changed to the .highlightColor attribute.
     '''  <br />
-    ''' The return object is the **TNC** object returned as a List that contains the Found Items.
+    ''' The return object is the **_FoundNodes** object returned as a List that contains the Found Items.
     ''' </summary>
     ''' <param name="FindString">The text string to search for</param>
     ''' <param name="bWildCard">When set tot rue, checks whether the searched value contains the Find_string value.  Else, Checks
@@ -467,7 +467,7 @@ Public Class DLTreeViewExtender
                             Optional ByVal stopOnFirstMatch As Boolean = False,
                             Optional ByVal stopOnFirstVisibleMatch As Boolean = True, Optional ByVal level As Integer = 0) As List(Of TreeNode)
 
-        ' Results collect in the TNC field, and that same list instance is returned. Matches come
+        ' Results collect in the _FoundNodes field, and that same list instance is returned. Matches come
         ' in depth-first order, parent before children. A node that matches in more than one of
         ' name, text and tag is added once for each field.
         With Me  'This TreeView is referred to in code as the .object.
@@ -475,7 +475,7 @@ Public Class DLTreeViewExtender
 
             ' **** DECLARE LOCAL VARIABLES ****
             Dim sTagValue As String = ""
-            Dim VIS_FLAG As Boolean = False
+            Dim visibleMatch As Boolean = False
 
 
             ' **** SET DEFAULTS if NOT PASSED ****
@@ -497,7 +497,7 @@ Public Class DLTreeViewExtender
 
                 ' Cleared only at the top level; nested calls append. Any list returned by an
                 ' earlier call is this same object, so it is emptied here too.
-                TNC.Clear()
+                _FoundNodes.Clear()
 
                 If .Nodes.Count > 0 Then
                     ' For a top-level node NodeRoot returns the node itself. internalRoot is only
@@ -528,21 +528,21 @@ Public Class DLTreeViewExtender
                             ' match case-insensitive. A Nothing FindString throws here.
                             If xNode.Name.ToString.ToLower.Contains(FindString.ToLower) Then
                                 WriteDebug("Adding " & xNode.fullpath)
-                                TNC.Add(xNode)
-                                VIS_FLAG = _ExpandMarkNode(xNode, expandFoundNodes, highLightResults, selectFirstItem)
-                                ' VIS_FLAG is True only when selectFirstItem is set and the node
+                                _FoundNodes.Add(xNode)
+                                visibleMatch = _ExpandMarkNode(xNode, expandFoundNodes, highLightResults, selectFirstItem)
+                                ' visibleMatch is True only when selectFirstItem is set and the node
                                 ' was selected, so stopOnFirstVisibleMatch has no effect without
                                 ' selectFirstItem.
-                                If stopOnFirstMatch = True Or (stopOnFirstVisibleMatch And VIS_FLAG) Then
-                                    Return TNC
+                                If stopOnFirstMatch = True Or (stopOnFirstVisibleMatch And visibleMatch) Then
+                                    Return _FoundNodes
                                 End If
                             End If
                         Else
                             If xNode.Name.ToString.ToLower = FindString.ToLower Then
-                                TNC.Add(xNode)
-                                VIS_FLAG = _ExpandMarkNode(xNode, expandFoundNodes, highLightResults, selectFirstItem)
-                                If stopOnFirstMatch = True Or (stopOnFirstVisibleMatch And VIS_FLAG) Then
-                                    Return TNC
+                                _FoundNodes.Add(xNode)
+                                visibleMatch = _ExpandMarkNode(xNode, expandFoundNodes, highLightResults, selectFirstItem)
+                                If stopOnFirstMatch = True Or (stopOnFirstVisibleMatch And visibleMatch) Then
+                                    Return _FoundNodes
                                 End If
                             End If
                         End If
@@ -552,18 +552,18 @@ Public Class DLTreeViewExtender
                     If bSearchInText = True And xNode.Text.ToString IsNot Nothing Then
                         If bWildCard Then
                             If xNode.Text.ToString.ToLower.Contains(FindString.ToLower) Then
-                                TNC.Add(xNode)
-                                VIS_FLAG = _ExpandMarkNode(xNode, expandFoundNodes, highLightResults, selectFirstItem)
-                                If stopOnFirstMatch = True Or (stopOnFirstVisibleMatch And VIS_FLAG) Then
-                                    Return TNC
+                                _FoundNodes.Add(xNode)
+                                visibleMatch = _ExpandMarkNode(xNode, expandFoundNodes, highLightResults, selectFirstItem)
+                                If stopOnFirstMatch = True Or (stopOnFirstVisibleMatch And visibleMatch) Then
+                                    Return _FoundNodes
                                 End If
                             End If
                         Else
                             If xNode.Text.ToString.ToLower = FindString.ToLower Then
-                                TNC.Add(xNode)
-                                VIS_FLAG = _ExpandMarkNode(xNode, expandFoundNodes, highLightResults, selectFirstItem)
-                                If stopOnFirstMatch = True Or (stopOnFirstVisibleMatch And VIS_FLAG) Then
-                                    Return TNC
+                                _FoundNodes.Add(xNode)
+                                visibleMatch = _ExpandMarkNode(xNode, expandFoundNodes, highLightResults, selectFirstItem)
+                                If stopOnFirstMatch = True Or (stopOnFirstVisibleMatch And visibleMatch) Then
+                                    Return _FoundNodes
                                 End If
                             End If
                         End If
@@ -580,39 +580,39 @@ Public Class DLTreeViewExtender
 
                         If bWildCard Then
                             If sTagValue.Contains(FindString.ToLower) Then
-                                TNC.Add(xNode)
-                                VIS_FLAG = _ExpandMarkNode(xNode, expandFoundNodes, highLightResults, selectFirstItem)
-                                If stopOnFirstMatch = True Or (stopOnFirstVisibleMatch And VIS_FLAG) Then
-                                    Return TNC
+                                _FoundNodes.Add(xNode)
+                                visibleMatch = _ExpandMarkNode(xNode, expandFoundNodes, highLightResults, selectFirstItem)
+                                If stopOnFirstMatch = True Or (stopOnFirstVisibleMatch And visibleMatch) Then
+                                    Return _FoundNodes
                                 End If
                             End If
                         Else
                             If sTagValue = FindString.ToLower Then
-                                TNC.Add(xNode)
-                                VIS_FLAG = _ExpandMarkNode(xNode, expandFoundNodes, highLightResults, selectFirstItem)
-                                If stopOnFirstMatch = True Or (stopOnFirstVisibleMatch And VIS_FLAG) Then
-                                    Return TNC
+                                _FoundNodes.Add(xNode)
+                                visibleMatch = _ExpandMarkNode(xNode, expandFoundNodes, highLightResults, selectFirstItem)
+                                If stopOnFirstMatch = True Or (stopOnFirstVisibleMatch And visibleMatch) Then
+                                    Return _FoundNodes
                                 End If
                             End If
                         End If
                     End If
 
-                    If stopOnFirstMatch = True And TNC.Count > 0 Then
-                        Return TNC
+                    If stopOnFirstMatch = True And _FoundNodes.Count > 0 Then
+                        Return _FoundNodes
                     End If
 
                     ' GetNodeCount(True) counts all descendants, so more than zero simply means
                     ' the node has children.
                     If xNode.GetNodeCount(True) > 0 Then
-                        ' The recursive call adds into the same TNC field, so its return value is
+                        ' The recursive call adds into the same _FoundNodes field, so its return value is
                         ' not needed. Only stopOnFirstMatch is checked again after it returns. A
                         ' nested level that stops on a visible match ends only that level, and
                         ' this loop goes on with the next sibling.
                         FindAll(FindString, bWildCard, bSearchInName, bSearchInText, bSearchInTag, xNode, highLightResults, expandFoundNodes, True, addHighlightTag, selectFirstItem, stripHighlightTags, stopOnFirstMatch, stopOnFirstVisibleMatch, level + 1)
                     End If
 
-                    If stopOnFirstMatch = True And TNC.Count > 0 Then
-                        Return TNC
+                    If stopOnFirstMatch = True And _FoundNodes.Count > 0 Then
+                        Return _FoundNodes
                     End If
 
                 Next
@@ -626,7 +626,7 @@ Public Class DLTreeViewExtender
                 End If
             End Try
 
-            Return TNC
+            Return _FoundNodes
 
         End With
 
@@ -640,7 +640,7 @@ Public Class DLTreeViewExtender
         Me.Font = New Font(Me.Font.FontFamily, newSize)
     End Sub
 
-    Private TNC As New List(Of TreeNode)
+    Private _FoundNodes As New List(Of TreeNode)
 
     Public Function RemoveAllByName(ByVal sNodeName As String) As Boolean
         Try
@@ -648,9 +648,9 @@ Public Class DLTreeViewExtender
             ' stopOnFirstVisibleMatch all True, each search level returns at its first selected
             ' match, so at most one direct member of each sibling collection is removed. The hit
             ' is also selected, and HighlightedNodes is cleared.
-            TNC = FindAll(sNodeName, False, True, True, True, Nothing, False, True, True, True, True, True, False, True)
-            For i As Integer = 0 To TNC.Count - 1
-                TNC.Item(i).Remove()
+            _FoundNodes = FindAll(sNodeName, False, True, True, True, Nothing, False, True, True, True, True, True, False, True)
+            For i As Integer = 0 To _FoundNodes.Count - 1
+                _FoundNodes.Item(i).Remove()
             Next
             Return True
         Catch Ex As Exception
@@ -691,21 +691,21 @@ Public Class DLTreeViewExtender
 
     End Sub
     Private Sub TimerTickBegin()
-        If _swTimer Is Nothing Then
-            _swTimer = New Windows.Forms.Timer
+        If _dragHoldTimer Is Nothing Then
+            _dragHoldTimer = New Windows.Forms.Timer
             ' A press must be held 500 ms before the drag starts. The interval is only set when
             ' the timer is first created.
-            _swTimer.Interval = 500
+            _dragHoldTimer.Interval = 500
         End If
-        _swTimer.Enabled = True
+        _dragHoldTimer.Enabled = True
     End Sub
     Private Sub TimerTickEnd()
-        If _swTimer IsNot Nothing Then
-            _swTimer.Enabled = False
+        If _dragHoldTimer IsNot Nothing Then
+            _dragHoldTimer.Enabled = False
         End If
     End Sub
 
-    Private Sub _swTimer_Tick(sender As Object, e As EventArgs) Handles _swTimer.Tick
+    Private Sub _dragHoldTimer_Tick(sender As Object, e As EventArgs) Handles _dragHoldTimer.Tick
         ' One hold starts one drag: the drag swallows the mouse release that would stop the timer.
         TimerTickEnd()
         Try
@@ -1016,8 +1016,8 @@ Public Class DLTreeViewExtender
     ''' <param name="nodetag"></param>
     ''' <returns></returns>
     Public Function getNodesByTag(ByVal nodetag As String) As List(Of TreeNode)
-        ' selectFirstItem is False, so VIS_FLAG never stops the search and every tag match is
-        ' collected. The returned list is the shared TNC instance, and the next FindAll call
+        ' selectFirstItem is False, so visibleMatch never stops the search and every tag match is
+        ' collected. The returned list is the shared _FoundNodes instance, and the next FindAll call
         ' empties and refills it, so copy it to keep it.
         getNodesByTag = FindAll(nodetag, False, False, False, True, , False, False, True, False, False, True, False, True)
     End Function
