@@ -103,11 +103,11 @@ Public Class DLSQLAuthDialogClass
 		_GetFirstOccuranceOfChar = -1
 		Dim lstcharlist() As Char = AllowedChars.ToCharArray()
 		Try
-			Dim lngDummyCounter As Integer = 0
-			For lngCharacter = 0 To lstcharlist.GetLength(0) - 1
-				lngDummyCounter = InStr(LCase(TheString), lstcharlist(lngCharacter))
-				If lngDummyCounter > 0 And (lngDummyCounter < _GetFirstOccuranceOfChar Or _GetFirstOccuranceOfChar = -1) Then _
-				 _GetFirstOccuranceOfChar = lngDummyCounter
+			Dim position As Integer = 0
+			For charIndex = 0 To lstcharlist.GetLength(0) - 1
+				position = InStr(LCase(TheString), lstcharlist(charIndex))
+				If position > 0 And (position < _GetFirstOccuranceOfChar Or _GetFirstOccuranceOfChar = -1) Then _
+				 _GetFirstOccuranceOfChar = position
 			Next
 		Catch ex As Exception
 			ReportError(ex)
@@ -165,9 +165,9 @@ Public Class DLSQLAuthDialogClass
 	End Function
 
 	''' <summary>
-	''' Every probe thread runs this same loop over the shared Machines array. A machine with Status
-	''' 0 is set to -1 before probing so the other threads skip it. After the probe it is 1 if the
-	''' port answered and 2 if it did not.
+	''' Every probe thread runs this same loop over the shared Machines array. A pending machine is
+	''' marked in progress before probing so the other threads skip it. After the probe it is marked
+	''' a success if the port answered and a failure if it did not.
 	''' </summary>
 	Private Sub _TestMachinePort()
 		Dim myBrowser As New MasterBrowseList(MyLogger)
@@ -179,15 +179,15 @@ Public Class DLSQLAuthDialogClass
 				' The check and the claim are made under one lock, so only one thread takes each machine.
 				Dim claimed As Boolean
 				SyncLock Machines
-					claimed = (Machines(x).Status = 0)
-					If claimed Then Machines(x).Status = -1
+					claimed = (Machines(x).Status = MasterBrowseList.SCANSTATUS.DetectionPending)
+					If claimed Then Machines(x).Status = MasterBrowseList.SCANSTATUS.DetectionInProgress
 				End SyncLock
 				If claimed Then
 					With Machines(x)
 						If myBrowser.CheckServerPort(
 					  .Name, .TestedPort, strResponse) Then
 
-							Machines(x).Status = 1
+							Machines(x).Status = MasterBrowseList.SCANSTATUS.DetectionSuccess
 
 							' A readable run longer than 5 characters is used as the comment. If
 							' there is none, the response is tried again with its first 7
@@ -201,7 +201,7 @@ Public Class DLSQLAuthDialogClass
 							End If
 
 						Else
-							Machines(x).Status = 2
+							Machines(x).Status = MasterBrowseList.SCANSTATUS.DetectionFailure
 						End If
 					End With
 				End If
@@ -247,14 +247,14 @@ Public Class DLSQLAuthDialogClass
 			Dim t As New Stopwatch
 			t.Start()
 			' This waits a fixed 8 seconds whether or not the probe threads have finished.
-			' Machines not yet at Status 1 by then are left out of the table.
+			' Machines not yet marked a success by then are left out of the table.
 			While t.Elapsed().Seconds < 8
 			End While
 			t.Stop()
 
 			For x = 0 To Machines.Length - 1
 
-				If Machines(x).Status = 1 Then
+				If Machines(x).Status = MasterBrowseList.SCANSTATUS.DetectionSuccess Then
 
 					ServerRow = GetMySQLServerList.NewRow()
 
@@ -337,7 +337,7 @@ Public Class DLSQLAuthDialogClass
 
 	Private Sub ReportError(ex As Exception,
 							Optional MoreInfo As String = "",
-						 Optional Severity As DLLogger.LogSeverity_Enum = DLLogger.LogSeverity_Enum.error_)
+						 Optional Severity As DLLogger.LogSeverity_Enum = DLLogger.LogSeverity_Enum.ERROR_)
 
 		_WriteToLog(Now() + " - " + ex.Message + " [source:DLSQLAuthDialog] " + MoreInfo, Severity)
 		' Kept so callers can read it through LastException.
@@ -361,31 +361,31 @@ Public Class DLSQLAuthDialogClass
 
 	Function ConnectionValidate() As GalteZa.SqlLib.Connection_Status_Enum
 
-		Dim MySQLLib As SqlLib = _SqllibConnection
+		Dim connectionLib As SqlLib = _SqllibConnection
 
 		Try
 
-			MySQLLib.Settings = ConnectionSettings
+			connectionLib.Settings = ConnectionSettings
 
 			' Lets the form repaint before validation blocks this thread.
 			Application.DoEvents()
 
-			Dim x As New Stopwatch
+			Dim stopWatchBusy As New Stopwatch
 
-			x.Start()
+			stopWatchBusy.Start()
 
-			_ConnectionStatus = MySQLLib.ValidateConnectionStatusAsync()
+			_ConnectionStatus = connectionLib.ValidateConnectionStatusAsync()
 
 			' Retries once, and only when the failure came back in under 2 seconds. A slower
 			' failure is reported without a retry.
 			If _ConnectionStatus = GalteZa.SqlLib.Connection_Status_Enum.Failed _
-			 And x.Elapsed.Seconds < 2 Then
+			 And stopWatchBusy.Elapsed.Seconds < 2 Then
 				MyLogger.WriteToLog("[SQLAuthDialog]: Retrying Server Connection",
 				DLLogger.LogSeverity_Enum.Warning, "")
-				_ConnectionStatus = MySQLLib.ValidateConnectionStatusAsync()
+				_ConnectionStatus = connectionLib.ValidateConnectionStatusAsync()
 			End If
 
-			_LastConnectionString = MySQLLib.ConnectionString
+			_LastConnectionString = connectionLib.ConnectionString
 
 			Application.DoEvents()
 
@@ -400,7 +400,7 @@ Public Class DLSQLAuthDialogClass
 
 	End Function
 
-	PRivate Sub _WriteToLog(msg As String, Optional severity As DLLogger.LogSeverity_Enum = DLLogger.LogSeverity_Enum.Info)
+	Private Sub _WriteToLog(msg As String, Optional severity As DLLogger.LogSeverity_Enum = DLLogger.LogSeverity_Enum.Info)
 
 		' Falls back to the console when no logger is set.
 		If MyLogger IsNot Nothing Then
@@ -413,7 +413,7 @@ Public Class DLSQLAuthDialogClass
 
 		End If
 
-	End sub
+	End Sub
 
 	Shared Function _ProtocolTextToEnum(sProtocolText As String) As GalteZa.SQLLibConnectionSettings.Server_Protocol_Enum
 

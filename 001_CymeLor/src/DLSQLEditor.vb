@@ -234,10 +234,10 @@ Public Class DLSQLEditor
     Public Sub DLSQLEditor_Keyup(sender As Object,
                                  e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown, SQLText.KeyDown
         If e.Control = True And e.KeyCode = Keys.F11 Then
-            DoZoom(1, True, 1)
+            DoZoom(True, True, 1)
         End If
         If e.Control = True And e.KeyCode = Keys.F12 Then
-            DoZoom(0, True, 1)
+            DoZoom(False, True, 1)
         End If
 
     End Sub
@@ -298,17 +298,17 @@ Public Class DLSQLEditor
     End Sub
 
     Private Sub mnuZoomIn_Click(sender As System.Object, e As System.EventArgs) Handles mnuZoomIn.Click
-        DoZoom(1)
+        DoZoom(True)
     End Sub
     Private Sub mnuZoomOut_Click(sender As System.Object, e As System.EventArgs) Handles mnuZoomOut.Click
-        DoZoom(0)
+        DoZoom(False)
     End Sub
     Private Sub SQLText_MouseWheel(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles SQLText.MouseWheel
         If Me.mnuZoomOnMouseScroll.Checked = True Then
             If e.Delta > 0 Then
-                DoZoom(1)
+                DoZoom(True)
             Else
-                DoZoom(0)
+                DoZoom(False)
             End If
         End If
     End Sub
@@ -340,8 +340,8 @@ Public Class DLSQLEditor
         Dim iResult As Integer = 0
 
         With SQLText
-            Dim texto As String = .Document.TextContent
-            iFind = InStr(texto.ToLower, sText.ToLower)
+            Dim documentText As String = .Document.TextContent
+            iFind = InStr(documentText.ToLower, sText.ToLower)
 
             While iFind > 0
                 If iFind > 0 Then
@@ -349,7 +349,7 @@ Public Class DLSQLEditor
                     Dim m As New ICSharpCode.TextEditor.Document.TextMarker(iFind - 1, Len(sText), ICSharpCode.TextEditor.Document.TextMarkerType.SolidBlock, System.Drawing.Color.Yellow)
                     .Document.MarkerStrategy.AddMarker(m)
                 End If
-                iFind = InStr(iFind + 1, texto.ToLower, sText.ToLower)
+                iFind = InStr(iFind + 1, documentText.ToLower, sText.ToLower)
             End While
 
         End With
