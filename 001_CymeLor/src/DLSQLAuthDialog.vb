@@ -729,7 +729,7 @@ Partial Public Class DLSQLAuthDialog
     '------------------------
     Public Sub FillList(Optional ByVal bClearExisting As Boolean = False)
         Dim i As Integer
-        Dim oldItem As ListViewItem = Nothing
+        Dim serverItem As ListViewItem = Nothing
         Dim sVersion As String = ""
 
         Try
@@ -761,7 +761,7 @@ Partial Public Class DLSQLAuthDialog
             If DT_Servers IsNot Nothing Then
                 For i = 0 To DT_Servers.Rows.Count - 1
                     With DT_Servers.Rows(i)
-                        oldItem = DLSQLAuthDialogClass.AddServerItem(lvServers, DT_Servers.Rows(i))
+                        serverItem = DLSQLAuthDialogClass.AddServerItem(lvServers, DT_Servers.Rows(i))
 
 
                         'figure out SQL Server version and put in the appropriate group
@@ -777,23 +777,23 @@ Partial Public Class DLSQLAuthDialog
 
                         Select Case Val(sVersion)
                             Case 8
-                                oldItem.Group = lvServers.Groups("grp_2000")
+                                serverItem.Group = lvServers.Groups("grp_2000")
                             Case 9
-                                oldItem.Group = lvServers.Groups("grp_2005")
+                                serverItem.Group = lvServers.Groups("grp_2005")
                             Case 10
-                                oldItem.Group = lvServers.Groups("grp_2008")
+                                serverItem.Group = lvServers.Groups("grp_2008")
                             Case 11
-                                oldItem.Group = lvServers.Groups("grp_2012")
+                                serverItem.Group = lvServers.Groups("grp_2012")
                             Case 12
-                                oldItem.Group = lvServers.Groups("grp_2014")
+                                serverItem.Group = lvServers.Groups("grp_2014")
                             Case 13
-                                oldItem.Group = lvServers.Groups("grp_2016")
+                                serverItem.Group = lvServers.Groups("grp_2016")
                             Case 14
-                                oldItem.Group = lvServers.Groups("grp_2017")
+                                serverItem.Group = lvServers.Groups("grp_2017")
                             Case 15
-                                oldItem.Group = lvServers.Groups("grp_2019")
+                                serverItem.Group = lvServers.Groups("grp_2019")
                             Case 16
-                                oldItem.Group = lvServers.Groups("grp_2021")
+                                serverItem.Group = lvServers.Groups("grp_2021")
 
                             ' A non-empty version outside 8 to 16 gets its own group, named
                             ' "grp_Others_" plus the key, for example "grp_Others_5". Rows with no
@@ -804,14 +804,14 @@ Partial Public Class DLSQLAuthDialog
                                     newGroup.Name = "grp_Others_" & sVersion
                                     newGroup.Header = "Other Version: " & sVersion
                                     If lvServers.Groups(newGroup.Name) Is Nothing Then lvServers.Groups.Add(newGroup)
-                                    oldItem.Group = lvServers.Groups(newGroup.Name)
+                                    serverItem.Group = lvServers.Groups(newGroup.Name)
                                     newGroup = Nothing
                                 Else
-                                    oldItem.Group = lvServers.Groups("grp_Others")
+                                    serverItem.Group = lvServers.Groups("grp_Others")
                                 End If
                         End Select
 
-                        oldItem.ImageKey = "Database1"
+                        serverItem.ImageKey = "Database1"
                     End With
                 Next
             End If

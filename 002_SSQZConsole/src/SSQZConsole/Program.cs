@@ -18,10 +18,10 @@ namespace SSQZConsole
         {
             if (CommandLineArgs.Length == 0)
             {
-                ConsoleColor i = Console.ForegroundColor;
+                ConsoleColor previousColor = Console.ForegroundColor;
                 Console.ForegroundColor = ConsoleColor.DarkYellow;
                 Console.WriteLine("Missing configuration values! Please refer to the documentation for further details");
-                Console.ForegroundColor = i;
+                Console.ForegroundColor = previousColor;
                 return;
             }
           
