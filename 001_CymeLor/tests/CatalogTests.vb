@@ -175,6 +175,7 @@ Public Class CatalogTests
     Public Sub DLSqlObjectSearch_EnterSearchesAndASearchThatCannotRunRaisesNoOldResults()
         Dim logger As New DLLogger("CymeLorTests_search")
         Dim mtp As New SQLLibMultiplier(SqlLibConnectionTests.TestLib(ST.MySQL_Server))
+        ReceiveWorkerCompletionsOnThisThread()
         Using form As New Form, search As New DLSqlObjectSearch With {.RepositorySqlMultiplierObject = mtp, .LoggerWrapper = New Common.DLProjectWrapper(logger)}
             form.Controls.Add(search)
             form.Show()

@@ -31,6 +31,7 @@ Public Class DLSQLAuthDialogClassTests
 
     <Fact>
     Public Sub ServerListRefresh_FillsTheHostsListViewWithThisMachinesMariaDB()
+        ReceiveWorkerCompletionsOnThisThread()
         Dim dialog As New DLSQLAuthDialogClass With {.ConnectionSettings = SqlLibConnectionTests.TestLib(SQLLibConnectionSettings.Server_Type_Enum.MySQL_Server).Settings, .ServerList_ListView = New ListView}
         ' The scan that the constructor starts has to end before a refresh is taken.
         Dim scan As ComponentModel.BackgroundWorker = GetType(DLSQLAuthDialogClass).GetProperty("Thread_ServerList", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog)

@@ -10,6 +10,17 @@ Public Module ControlSearch
     Public Sub Invoke(target As Object, method As String, ParamArray args As Object())
         target.GetType.GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, args)
     End Sub
+
+    ''' <summary>
+    ''' Mono hands every background worker's completion to one hidden control, made by the first thread that made a
+    ''' control, and xunit runs tests on changing threads; a test that pumps messages until a worker ends makes that
+    ''' control on its own thread first, as a program's one UI thread has it.
+    ''' </summary>
+    Public Sub ReceiveWorkerCompletionsOnThisThread()
+        Dim receiver As New Control
+        receiver.CreateControl()
+        GetType(WindowsFormsSynchronizationContext).GetField("invoke_control", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)?.SetValue(Nothing, receiver)
+    End Sub
 End Module
 
 Public Class DLSQLEditorTests
