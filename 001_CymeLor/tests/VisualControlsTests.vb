@@ -58,7 +58,8 @@ Public Class VisualControlsTests
 
     <Fact>
     Public Sub AlphaButton_HoverFadesInAndOut_LeftClickRaisesButtonClick()
-        Dim b As New DLAlphaButton With {.Caption = "Go"}
+        ' Not a tab stop, so showing its form gives it no keyboard focus, which would start the same fade as a hover.
+        Dim b As New DLAlphaButton With {.Caption = "Go", .TabStop = False}
         Using Host(b)
             Dim inner As Ascend.Windows.Forms.GradientNavigationButton = Part(Of Ascend.Windows.Forms.GradientNavigationButton)(b, "btnButton")
             Assert.Equal(100, inner.Alpha)
