@@ -14,6 +14,7 @@ status=0
 xvfb-run -a mono "$runner" \
   001_CymeLor/tests/bin/Debug/net48/CymeLor.Tests.dll \
   002_SSQZConsole/tests/bin/Debug/net48/SSQZConsole.Tests.dll -noshadow 2>&1 | tee "$log" || status=$?
+grep -E '\[FAIL\]' "$log" || true
 grep -E '^ +\S+ +Total: ' "$log" | sed -E 's/.*Total: *([0-9]+), Errors: *([0-9]+), Failed: *([0-9]+), Skipped: *([0-9]+).*/\1 \2 \3 \4/' |
   awk '{t+=$1; e+=$2; f+=$3; s+=$4} END {printf "tests: %d passed, %d failed, %d skipped\n", t-e-f-s, f+e, s}'
 rm -f "$log"
