@@ -208,7 +208,8 @@ Public Class VisualControlsTests
 
     <Fact>
     Public Sub SmartTextbox_FocusFadesTheBackColourBothWays()
-        Dim s As New DLSmartTextbox With {.BackcolorFocus = Color.Yellow, .BackcolorLostFocus = Color.White}
+        ' Not a tab stop, so showing its form starts no fade of its own before the raised focus events.
+        Dim s As New DLSmartTextbox With {.BackcolorFocus = Color.Yellow, .BackcolorLostFocus = Color.White, .TabStop = False}
         Using Host(s)
             Dim box As TextBox = Part(Of TextBox)(s, "txtValue")
             Dim seen As New HashSet(Of Integer)
