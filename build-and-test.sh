@@ -3,6 +3,9 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
+# xunit runs each test on a thread-pool thread, where a program has a UI thread of its own. More pool threads from the
+# start keep a socket's completion (the server scan's port probe waits 2 s for one) from queuing behind busy tests.
+export MONO_THREADS_PER_CPU=8
 
 for p in 001_CymeLor/tests/Tests.vbproj 002_SSQZConsole/tests/Tests.csproj 001_CymeLor/example/Example.vbproj; do
   dotnet build -nologo -v q "$p"
