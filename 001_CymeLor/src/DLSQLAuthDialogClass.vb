@@ -361,11 +361,9 @@ Public Class DLSQLAuthDialogClass
 
 	Function ConnectionValidate() As GalteZa.SqlLib.Connection_Status_Enum
 
-		Dim connectionLib As SqlLib = _SqllibConnection
-
 		Try
 
-			connectionLib.Settings = ConnectionSettings
+			_SqllibConnection.Settings = ConnectionSettings
 
 			' Lets the form repaint before validation blocks this thread.
 			Application.DoEvents()
@@ -374,7 +372,7 @@ Public Class DLSQLAuthDialogClass
 
 			stopWatchBusy.Start()
 
-			_ConnectionStatus = connectionLib.ValidateConnectionStatusAsync()
+			_ConnectionStatus = _SqllibConnection.ValidateConnectionStatusAsync()
 
 			' Retries once, and only when the failure came back in under 2 seconds. A slower
 			' failure is reported without a retry.
@@ -382,10 +380,10 @@ Public Class DLSQLAuthDialogClass
 			 And stopWatchBusy.Elapsed.Seconds < 2 Then
 				MyLogger.WriteToLog("[SQLAuthDialog]: Retrying Server Connection",
 				DLLogger.LogSeverity_Enum.Warning, "")
-				_ConnectionStatus = connectionLib.ValidateConnectionStatusAsync()
+				_ConnectionStatus = _SqllibConnection.ValidateConnectionStatusAsync()
 			End If
 
-			_LastConnectionString = connectionLib.ConnectionString
+			_LastConnectionString = _SqllibConnection.ConnectionString
 
 			Application.DoEvents()
 
